@@ -44,4 +44,14 @@ Namespace My
             End Get
         End Property
     End Class
+
+    ' My.Settings is the one shared set of values, Properties.Settings.Default.
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module MySettingsProperty
+        Friend ReadOnly Property Settings() As Global.Properties.Settings
+            Get
+                Return Global.Properties.Settings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
