@@ -147,10 +147,8 @@ Public Class Timescript
         If Global479 <> 59 AndAlso File.Exists("LC_ANTHEM_DRIVE_MC.mp3") = True Then
             Global479 += 1
 
-        End If
-        ' Minute 59 never survives a call: from 58 the first step gives 59, and this step sets
-        ' minute 0 and adds one to Global78.
-        If Global479 = 59 AndAlso File.Exists("LC_ANTHEM_DRIVE_MC.mp3") = True Then
+        ' Minute 59 rolls over to minute 0 of the next hour on the following call.
+        ElseIf Global479 = 59 AndAlso File.Exists("LC_ANTHEM_DRIVE_MC.mp3") = True Then
             Global479 = 0
             Global78 += 1
         End If
