@@ -49,6 +49,7 @@ Public Class Controlscript : Inherits Script
 
         Dim RCDeloreanTimer = New GTA.Timer(1, True)
         AddHandler RCDeloreanTimer.Tick, AddressOf RCDelorean_Tick
+        RCDeloreanTimer.Start()
 
 
         FirstTimeBoolean = True
