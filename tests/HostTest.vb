@@ -22,13 +22,35 @@ Public MustInherit Class HostTest
         End Get
     End Property
 
+    ''' <summary>A car of the model at the player's side with the player at its wheel.</summary>
+    Protected Shared Function Drive(model As String, Optional speed As Single = 0) As Vehicle
+        Dim car = World.CreateVehicle(model, PlayerPed.Position)
+        PlayerPed.WarpIntoVehicle(car, VehicleSeat.Driver)
+        car.Speed = speed
+        Return car
+    End Function
+
     Protected Shared Sub Frames(count As Integer)
         For i = 1 To count
             Host.Frame()
         Next
     End Sub
 
-    Protected Shared Function Setting(name As String) As String
-        Return Convert.ToString(Host.Setting(name))
+    Protected Shared Property Setting(name As String) As String
+        Get
+            Return Convert.ToString(Host.Setting(name))
+        End Get
+        Set(value As String)
+            Host.Setting(name) = value
+        End Set
+    End Property
+
+    ''' <summary>The log lines from the given count on.</summary>
+    Protected Shared Function LogFrom(count As Integer) As List(Of String)
+        Return Host.Log.Skip(count).ToList()
+    End Function
+
+    Protected Shared Function Errors() As List(Of String)
+        Return Host.Log.Where(Function(l) l.StartsWith("error")).ToList()
     End Function
 End Class
