@@ -50,6 +50,12 @@ Public MustInherit Class HostTest
         Return Host.Log.Skip(count).ToList()
     End Function
 
+    ''' <summary>The textures of the last frame's sprites drawn in the colour of that name.</summary>
+    Protected Shared Function Sprites(color As String) As List(Of String)
+        Return Host.Draws.Where(Function(d) d.StartsWith("sprite ") AndAlso d.EndsWith(" " & color)).
+                          Select(Function(d) d.Split(" "c)(1)).ToList()
+    End Function
+
     Protected Shared Function Errors() As List(Of String)
         Return Host.Log.Where(Function(l) l.StartsWith("error")).ToList()
     End Function
