@@ -133,7 +133,9 @@ Public Class Sparkscript
                     myextra = [Function].Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), Player.Character.CurrentVehicle, 5, 0)
                 End If
 
-                If Player.Character.CurrentVehicle.Speed * 2.7 < 84 Then
+                ' This test uses <= 84, so at exactly 84 both calls run and the later one leaves
+                ' 1.
+                If Player.Character.CurrentVehicle.Speed * 2.7 <= 84 Then
                     myextra = [Function].Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), Player.Character.CurrentVehicle, 5, 1)
                 End If
 
