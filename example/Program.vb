@@ -93,7 +93,9 @@ Module Program
         Next
     End Sub
 
+    ''' <summary>A Keys name; a lone digit is its number key (3 is D3).</summary>
     Private Function KeyOf(name As String) As Keys
+        If name.Length = 1 AndAlso Char.IsDigit(name(0)) Then name = "D" & name
         Return DirectCast([Enum].Parse(GetType(Keys), name, True), Keys)
     End Function
 
