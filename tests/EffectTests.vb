@@ -3,10 +3,6 @@
 Public Class EffectTests
     Inherits HostTest
 
-    Private Shared Function Count(prefix As String, Optional from As Integer = 0) As Integer
-        Return LogFrom(from).Where(Function(l) l.StartsWith(prefix)).Count()
-    End Function
-
     <Fact>
     Sub RefuellingInTheCarTakes3400msAndFillsTheFusion()
         Dim car = Drive("246", 29)

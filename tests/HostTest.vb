@@ -45,6 +45,11 @@ Public MustInherit Class HostTest
         End Set
     End Property
 
+    ''' <summary>How many log lines from the given count on start with the prefix.</summary>
+    Protected Shared Function Count(prefix As String, Optional from As Integer = 0) As Integer
+        Return LogFrom(from).Where(Function(l) l.StartsWith(prefix)).Count()
+    End Function
+
     ''' <summary>The log lines from the given count on.</summary>
     Protected Shared Function LogFrom(count As Integer) As List(Of String)
         Return Host.Log.Skip(count).ToList()

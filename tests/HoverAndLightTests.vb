@@ -2,10 +2,6 @@
 Public Class HoverAndLightTests
     Inherits HostTest
 
-    Private Shared Function Count(prefix As String, Optional from As Integer = 0) As Integer
-        Return LogFrom(from).Where(Function(l) l.StartsWith(prefix)).Count()
-    End Function
-
     ''' <summary>How many enabled lights stand at these offsets of the car.</summary>
     Private Shared Function LightsAt(car As Vehicle, ParamArray offsets As Vector3()) As Integer
         Return offsets.Where(Function(o) World.Lights.Any(Function(l) l.Enabled AndAlso l.Position.DistanceTo(car.GetOffsetPosition(o)) < 0.001)).Count()

@@ -79,7 +79,7 @@ Public Class RadioControlTests
     Sub TheDepartureHidesTheCarInFireAndTheTickerRecordsTheTrip()
         Dim car = Depart("10")
         Assert.False(car.Visible Or car.EngineRunning)
-        Assert.Equal(82, Host.Log.Where(Function(l) l.StartsWith("fire at")).Count())
+        Assert.Equal(82, Count("fire at"))
         Assert.Contains("fires out: 82 within 500 of (0, 0, 0)", Host.Log)
         Assert.False(PlayerPed.isInVehicle())
         Assert.True(World.Peds.Single().Deleted)
@@ -100,7 +100,7 @@ Public Class RadioControlTests
         Setting("RCDelorean") = Setting("CurData")
         Dim mark = Host.Log.Count
         Frames(1)
-        Assert.Equal(3, LogFrom(mark).Where(Function(l) l.StartsWith("explosion")).Count())
+        Assert.Equal(3, Count("explosion", mark))
         Assert.True(car.Visible And car.EngineRunning)
         Assert.Equal(DoorLock.None, car.DoorLock)
         Assert.Equal(30.0F, car.Speed)

@@ -29,10 +29,6 @@ Public Class TimeCircuitTests
         Return car
     End Function
 
-    Private Shared Function Explosions() As Integer
-        Return Host.Log.Where(Function(l) l.StartsWith("explosion")).Count()
-    End Function
-
     <Fact>
     Sub AddTogglesTheModeInTheFiveCarsOnly()
         Drive("Sultan")
@@ -104,7 +100,7 @@ Public Class TimeCircuitTests
         Host.Press(Keys.Return)
         Host.Press(Keys.Return)
         Frames(1)
-        Assert.Equal(1, Explosions())
+        Assert.Equal(1, Count("explosion"))
         Assert.DoesNotContain(Host.Log, Function(l) l.StartsWith("fire at"))
         Assert.Equal("0", Setting("ReleadFusion"))
         For Each name In {"WeatherChange", "Realtime", "CleanUp", "TailSmoke", "TutorialTimeTravel", "CantGetOut"}
@@ -125,9 +121,9 @@ Public Class TimeCircuitTests
         Dim car = ReadyToJump(instacut:=False)
         Dim departure = World.CurrentDate
         Frames(1)
-        Assert.Equal(82, Host.Log.Where(Function(l) l.StartsWith("fire at")).Count())
+        Assert.Equal(82, Count("fire at"))
         Assert.Contains("fires out: 82 within 500 of (0, 0, 0)", Host.Log)
-        Assert.Equal(4, Explosions())
+        Assert.Equal(4, Count("explosion"))
         Assert.True(Host.Log.IndexOf("fade out 250 ms") < Host.Log.IndexOf("fade in 165 ms"))
         Assert.Equal(departure.AddDays(2), World.CurrentDate)
         Assert.Equal(30.0F, car.Speed)
@@ -149,7 +145,7 @@ Public Class TimeCircuitTests
                 Case "speed" : car.Speed = 32
             End Select
             Frames(1)
-            Assert.Equal(0, Explosions())
+            Assert.Equal(0, Count("explosion"))
         Next
     End Sub
 

@@ -14,10 +14,6 @@ Public Class WorldTests
         End Get
     End Property
 
-    Private Shared Function Count(prefix As String, Optional from As Integer = 0) As Integer
-        Return LogFrom(from).Where(Function(l) l.StartsWith(prefix)).Count()
-    End Function
-
     ''' <summary>Runs the test with the file in place, restarted so that the scripts see it.</summary>
     Private Shared Sub WithFile(file As String, test As Action)
         IO.File.WriteAllText(file, "")
