@@ -25,13 +25,9 @@ Namespace GTA
 
     Public Class Font
         Public ReadOnly Property Name As String
-        Public ReadOnly Property Size As Single
-        Public ReadOnly Property Scaling As FontScaling
 
         Public Sub New(name As String, size As Single, scaling As FontScaling)
             Me.Name = name
-            Me.Size = size
-            Me.Scaling = scaling
         End Sub
     End Class
 
@@ -40,7 +36,7 @@ Namespace GTA
 
         Public Sub DrawSprite(texture As Texture, rect As RectangleF, color As Color)
             Host.Draws.Add(String.Format(CultureInfo.InvariantCulture, "sprite {0} at ({1:0.####}, {2:0.####}, {3:0.####}, {4:0.####}) {5}",
-                                         If(texture Is Nothing, "(none)", texture.Name), rect.X, rect.Y, rect.Width, rect.Height, color.Name))
+                                         texture.Name, rect.X, rect.Y, rect.Width, rect.Height, color.Name))
         End Sub
 
         Public Sub DrawText(text As String, x As Single, y As Single, font As Font)

@@ -139,7 +139,7 @@ Namespace GTA
         End Function
 
         ''' <summary>The shared settings objects of the loaded scripts.</summary>
-        Public Shared Function SettingsObjects() As List(Of ApplicationSettingsBase)
+        Private Shared Function SettingsObjects() As List(Of ApplicationSettingsBase)
             Return AppDomain.CurrentDomain.GetAssemblies().
                 Where(Function(a) a.Location.EndsWith(".net.dll", StringComparison.OrdinalIgnoreCase)).
                 SelectMany(Function(a) SettingsObjects(a)).ToList()

@@ -53,10 +53,7 @@ Namespace GTA.Native
     End Class
 
     Public Class Pointer
-        Public ReadOnly Property Type As Type
-
         Public Sub New(type As Type)
-            Me.Type = type
         End Sub
     End Class
 
