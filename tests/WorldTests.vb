@@ -136,6 +136,11 @@ Public Class WorldTests
         Host.Press(Keys.F12)
         Assert.Contains("This can be only activated outside the vehicle.", Host.Log.Last())
         World.Unseat(PlayerPed)
+        Setting("MissionFlag") = "1"
+        Host.Press(Keys.F12)
+        Assert.Equal(2, Count("PLAY_MISSION_COMPLETE_AUDIO"))
+        Assert.Equal(0, Count("teleport"))
+        Setting("MissionFlag") = "0"
         Host.Press(Keys.F12)
         Assert.Contains("teleport to (2207.55, 523.36, 5.94)", Host.Log)
         Assert.Equal("1", Setting("TutorialMission"))
