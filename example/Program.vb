@@ -53,9 +53,15 @@ Module Program
             Case "goto"
                 player.TeleportTo(VectorOf(words))
             Case "die"
-                character.Health = 0
+                If words.Length = 1 Then
+                    character.Health = 0
+                Else
+                    World.Peds.Concat({character}).Single(Function(p) p.Id = CInt(words(1))).Health = 0
+                End If
             Case "revive"
                 character.Health = 100
+            Case "wanted"
+                player.WantedLevel = CInt(words(1))
             Case "waypoint"
                 Host.Waypoint = New Blip With {.Position = VectorOf(words)}
             Case "multiplayer"
@@ -85,6 +91,9 @@ Module Program
         End If
         Console.WriteLine("clock: {0} ms, game time {1:yyyy-MM-dd HH:mm}", Host.Clock, World.Now)
         Console.WriteLine("settings: " & String.Join(", ", Host.ChangedSettings()))
+        Console.WriteLine(String.Format(CultureInfo.InvariantCulture, "density: peds {0}, cars {1}", World.PedDensity, World.CarDensity))
+        Dim lit = World.Lights.Where(Function(l) l.Enabled).Select(Function(l) l.Position.ToString()).ToList()
+        Console.WriteLine("lights on: " & If(lit.Count = 0, "none", String.Join(", ", lit)))
     End Sub
 
     Private Sub PrintLog(seen As Integer)
