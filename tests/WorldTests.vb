@@ -47,14 +47,14 @@ Public Class WorldTests
     <Fact>
     Sub InRealtimeTheClockShowsTheTimeOfTheJumpAndGainsAMinuteEvery60s()
         WithFile(Music, Sub()
-                            Setting("TimeHour") = "10"
+                            Setting("TimeHour") = "23"
                             Setting("TimeMinute") = "58"
                             Setting("changetime") = "1"
                             Setting("Realtime") = "1"
                             Frames(2)
                             Assert.Equal("0", Setting("changetime"))
-                            Assert.Equal("SET_CLOCK_TIME(10, 58)", Host.Log.Last(Function(l) l.StartsWith("SET_CLOCK_TIME")))
-                            For Each expected In {"10, 59", "11, 0", "11, 1"}
+                            Assert.Equal("SET_CLOCK_TIME(23, 58)", Host.Log.Last(Function(l) l.StartsWith("SET_CLOCK_TIME")))
+                            For Each expected In {"23, 59", "0, 0", "0, 1"}
                                 Host.Clock += 60000
                                 Frames(2)
                                 Assert.Equal("SET_CLOCK_TIME(" & expected & ")", Host.Log.Last(Function(l) l.StartsWith("SET_CLOCK_TIME")))
@@ -93,6 +93,7 @@ Public Class WorldTests
         Host.Natives("GET_MISSION_FLAG") = 2
         Frames(1)
         Assert.Equal("2", Setting("MissionFlag"))
+        Assert.Equal(1, Count("checkpoint shown at (2213.84, 424.41, 4.94)"))
         PlayerPed.Position = New Vector3(2213.84F, 424.41F, 4.94F)
         Frames(1)
         Assert.Equal(0, Count("fade"))
@@ -112,20 +113,21 @@ Public Class WorldTests
         Assert.Contains("Ped#" & driver.Id & " Hipster01AMM task: drive to Ped#1 player at 34", Host.Log)
         Assert.Equal(1, Count("explosion"))
         Assert.Equal(82, Count("fire at"))
+        Assert.True(World.Player.CanControlCharacter)
         Frames(3)
         Assert.Equal(1, Count("explosion"))
     End Sub
 
     <Fact>
-    Sub DocsMissionAsksToLeaveTheCarOrShowsTheCheckpointWithTheMark()
+    Sub DocsMissionAsksToLeaveTheCarAndHidesTheCheckpointWithTheMark()
         Drive("Sultan")
         PlayerPed.Position = New Vector3(2213.84F, 424.41F, 4.94F)
         Frames(1)
-        Assert.Contains("_DISPLAY_HELP_TEXT_THIS_FRAME(""STRING"", ""Please Exit Vehicle To Start the Mission!!!"", 3500, 1)", Host.Log)
+        Assert.Contains("BEGIN_TEXT_COMMAND_DISPLAY_HELP(""STRING"", ""Please Exit Vehicle To Start the Mission!!!"", 3500, 1)", Host.Log)
         WithFile(Mark, Sub()
                            PlayerPed.Position = New Vector3(2213.84F, 424.41F, 4.94F)
                            Frames(2)
-                           Assert.Equal(1, Count("checkpoint shown at (2213.84, 424.41, 4.94)"))
+                           Assert.Equal(0, Count("checkpoint shown"))
                            Assert.Empty(World.Vehicles)
                        End Sub)
     End Sub

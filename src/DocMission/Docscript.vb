@@ -88,7 +88,9 @@ Public Class Docscript
                 World.StartFire(TestDelorean.GetOffsetPosition(downLeft))
             Next
 
-            ' Clearing part2 stops the next tick from replaying the sequence.
+            ' The player gets back the control that DoMissionStart took. Clearing part2 stops the
+            ' next tick from replaying the sequence.
+            Player.CanControlCharacter = True
             part2 = False
 
         End If
@@ -96,7 +98,7 @@ Public Class Docscript
 
     Private Sub ShowMissionStart(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Tick
 
-        If Not showcheckpoint AndAlso File.Exists("scripts/Time2BlowFun.dat") Then
+        If Not showcheckpoint AndAlso Not File.Exists("scripts/Time2BlowFun.dat") Then
 
             checkpoint.Position = Missionstart
             checkpoint.Diameter = 1.5
@@ -115,15 +117,15 @@ Public Class Docscript
         ' The start needs the player on foot within 1.5 of Missionstart, showcheckpoint false,
         ' mission flag 0 and no .dat file.
         If Exists(checkpoint) AndAlso Player.Character.Position.DistanceTo(Missionstart) < 1.5 AndAlso Not Player.Character.isInVehicle AndAlso Not showcheckpoint AndAlso MissionFlag = 0 AndAlso Not File.Exists("scripts/Time2BlowFun.dat") Then
+            ' This is set before the waits below, so ticks run during them fail this condition and
+            ' cannot start the mission twice.
+            showcheckpoint = True
+
             ' The fade hides the teleport and spawns. It is reversed only at the end of this
             ' branch.
             Game.FadeScreenOut(250, True)
 
             Script.Wait(2500)
-
-            ' This is set before the waits below, so ticks run during them fail this condition and
-            ' cannot start the mission twice.
-            showcheckpoint = True
 
             checkpoint.Visible = False
             Dim gameDate As DateTime = World.CurrentDate
@@ -181,7 +183,7 @@ Public Class Docscript
 
     Private Sub DisplayTextUI(ByVal msg As String, ByVal ms As Integer)
         ' The help text is shown for ms milliseconds.
-        Native.Function.Call("_DISPLAY_HELP_TEXT_THIS_FRAME", "STRING", msg, ms, 1)
+        Native.Function.Call("BEGIN_TEXT_COMMAND_DISPLAY_HELP", "STRING", msg, ms, 1)
     End Sub
 End Class
 End Namespace

@@ -147,10 +147,11 @@ Public Class Timescript
         If Global479 <> 59 AndAlso File.Exists("LC_ANTHEM_DRIVE_MC.mp3") = True Then
             Global479 += 1
 
-        ' Minute 59 rolls over to minute 0 of the next hour on the following call.
+        ' Minute 59 rolls over to minute 0 of the next hour on the following call, and hour 23
+        ' to hour 0.
         ElseIf Global479 = 59 AndAlso File.Exists("LC_ANTHEM_DRIVE_MC.mp3") = True Then
             Global479 = 0
-            Global78 += 1
+            Global78 = (Global78 + 1) Mod 24
         End If
 
     End Sub

@@ -149,12 +149,14 @@ Public Class Tutscript
             done1 = True
         End If
 
-        If Tutorial1 = True AndAlso Tutorial2 = False AndAlso Player.Character.isInVehicle AndAlso done1 Then
+        ' The door is unlocked before the fade-out, so the player may be on foot by now; the
+        ' closing stage runs either way and deletes the car last sat in.
+        If Tutorial1 = True AndAlso Tutorial2 = False AndAlso done1 Then
             If Properties.Settings.Default.TutorialTimeTravel = 0 Then
                 done1 = False
                 ' The car is deleted before the teleport, so the player arrives on foot and the
                 ' heading is set on the character.
-                Player.Character.CurrentVehicle.Delete()
+                Player.LastVehicle.Delete()
                 Wait(1500)
 
                 Player.TeleportTo(EndMission)
