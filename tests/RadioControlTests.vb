@@ -94,6 +94,12 @@ Public Class RadioControlTests
 
     <Fact>
     Sub TheCarComesBackOnceCurDataReachesTheDestination()
+        Setting("RCDelorean") = "110519552204:"
+        Frames(1)
+        Setting("RCDelorean") = Setting("CurData")
+        Frames(1)
+        Assert.Empty(Errors())
+        Restart()
         Dim car = Depart("10")
         Frames(2)
         Assert.False(car.Visible)

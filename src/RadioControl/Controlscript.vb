@@ -251,8 +251,9 @@ Public Class Controlscript : Inherits Script
             Player.WantedLevel = 0
         End If
 
-        ' Re-arms re-entry whenever CurData differs from RCDelorean.
-        If Properties.Settings.Default.CurData <> Properties.Settings.Default.RCDelorean AndAlso Not Game.isMultiplayer AndAlso Not OKBool Then
+        ' Re-arms re-entry whenever CurData differs from RCDelorean, once a departure has set
+        ' the car that comes back.
+        If Properties.Settings.Default.CurData <> Properties.Settings.Default.RCDelorean AndAlso Not Game.isMultiplayer AndAlso Not OKBool AndAlso Exists(CurrentVehicle) Then
             OKBool = True
         End If
     End Sub
@@ -261,8 +262,9 @@ Public Class Controlscript : Inherits Script
         ' Fires once per arming, when CurData matches RCDelorean, and clears OKBool at the end.
         If Properties.Settings.Default.CurData = Properties.Settings.Default.RCDelorean AndAlso Not Game.isMultiplayer AndAlso OKBool Then
             Dim reader = New NAudio.Wave.WaveFileReader(AppCore.MediaResources.TimeTravel_reentry)
-            Dim channel = New NAudio.Wave.WaveChannel32(reader)
-            ' The sound plays asynchronously while the explosions below go on.
+            Dim channel = New NAudio.Wave.WaveChannel32(reader) With {.PadWithZeroes = False}
+            ' The sound plays asynchronously while the explosions below go on. Unpadded, it ends
+            ' with the sound, so the playback stops and releases its sound buffers.
             Dim p = New NAudio.Wave.DirectSoundOut()
             p.Init(channel)
             p.Play()
