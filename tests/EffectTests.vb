@@ -105,8 +105,9 @@ Public Class EffectTests
         Dim start = Host.Clock
         Frames(1)
         Assert.Equal(2, Count("5243("))
-        Assert.Equal(10, Count("1578(""5332"""))
-        Assert.True(Host.Clock - start >= 500)
+        Assert.Equal(14, Count("1578(""5332"""))
+        Assert.Equal(1, Count("1578(""5375"""))
+        Assert.True(Host.Clock - start >= 6600)
         For Each change In {"speed", "ReleadFusion", "model"}
             Restart()
             car = Drive(If(change = "model", "Sultan", "246"), If(change = "speed", 31, 32))

@@ -53,7 +53,9 @@ Public Class Sparkscript
             ' back.
             [Function].Call(AppCore.StringTable.ReadString(1654), myFX1)
             [Function].Call(AppCore.StringTable.ReadString(1654), myFX2)
-        ElseIf Player.Character.isInVehicle() AndAlso (Player.Character.CurrentVehicle.Model = AppCore.StringTable.ReadString(246) Or
+        End If
+        ' Still at speed after the passes above, four effects and then the extra effect follow.
+        If Player.Character.isInVehicle() AndAlso (Player.Character.CurrentVehicle.Model = AppCore.StringTable.ReadString(246) Or
         Player.Character.CurrentVehicle.Model = AppCore.StringTable.ReadString(257) Or
         Player.Character.CurrentVehicle.Model = AppCore.StringTable.ReadString(281) Or
         Player.Character.CurrentVehicle.Model = AppCore.StringTable.ReadString(5228) Or

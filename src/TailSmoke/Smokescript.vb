@@ -62,9 +62,10 @@ Public Class Smokescript
             Wait(1500)
             Wait(1500)
             ' WaveChannel32 turns the WAV reader into a 32-bit float stream before
-            ' DirectSoundOut.Init.
+            ' DirectSoundOut.Init. Unpadded, it ends with the sound, so the playback stops and
+            ' releases its sound buffers instead of playing silence for good.
             Dim SmokeWav As New NAudio.Wave.WaveFileReader(MediaResources.Smoke)
-            Dim s1 As New NAudio.Wave.WaveChannel32(SmokeWav)
+            Dim s1 As New NAudio.Wave.WaveChannel32(SmokeWav) With {.PadWithZeroes = False}
             Dim o As New NAudio.Wave.DirectSoundOut()
 
             o.Init(s1)
@@ -108,19 +109,21 @@ Public Class Smokescript
             [Function].Call(StringTable.ReadString(1654), frontmax2)
             [Function].Call(StringTable.ReadString(1654), h02L01)
             ' Resetting TailSmoke to 0 stops Tick1 and Tick2 from running their blocks again until
-            ' it is set back to 1.
+            ' it is set back to 1, and clearing jumped lets Tick2 spawn for the next sequence.
             Properties.Settings.Default.TailSmoke = 0
+            jumped = False
         End If
     End Sub
 
     ''' <summary>
-    ''' Spawns seven effects on the current car on every tick while TailSmoke is 1. Each call
-    ''' overwrites the previous handle stored in its field.
+    ''' Spawns seven effects on the current car once per sequence while TailSmoke is 1; jumped
+    ''' keeps it from spawning again until Tick1 has removed them.
     ''' </summary>
     Private Sub Smokescript_Tick2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Tick
         If Player.Character.isInVehicle AndAlso (Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(246), Model) Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(257), Model) Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) _
                                                                                         Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(281), Model) Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(292), Model)) _
-                                                                                        AndAlso Properties.Settings.Default.TailSmoke = 1 Then
+                                                                                        AndAlso Properties.Settings.Default.TailSmoke = 1 AndAlso Not jumped Then
+            jumped = True
             Dim car As Vehicle = Player.Character.CurrentVehicle
             h02R02 = [Function].Call(Of Integer)(StringTable.ReadString(1578), StringTable.ReadString(8068), car, 0, 2, 0, 0, 0, 0, 0.4)
             backred = [Function].Call(Of Integer)(StringTable.ReadString(1578), StringTable.ReadString(8068), car, 0, 2, 0, 0, 180, 0, 0.4)
