@@ -90,6 +90,9 @@ Public Class HoverAndLightTests
         Setting("BummingLIGHTS") = "148"
         Frames(1)
         Assert.Equal(4, Count("5678("))
+        Setting("Convert") = "145"
+        Frames(1)
+        Assert.Equal(4, Count("5678("))
         Drive("Sultan")
         Frames(1)
         Assert.False(World.Lights.Any(Function(l) l.Enabled))
@@ -140,12 +143,17 @@ Public Class HoverAndLightTests
             End Select
             Frames(1)
             Assert.Equal(0, LightsAt(car, RearLamps))
+            Assert.True(PlayerPed.WillFlyThroughWindscreen)
             car.Rotation = New Vector3()
             car.Position = New Vector3()
             PlayerPed.Health = 100
             Frames(1)
             Assert.Equal(2, LightsAt(car, RearLamps))
+            Assert.False(PlayerPed.WillFlyThroughWindscreen)
         Next
+        Host.HeldKeys.Remove(Keys.LShiftKey)
+        Frames(1)
+        Assert.True(PlayerPed.WillFlyThroughWindscreen)
     End Sub
 
     <Fact>

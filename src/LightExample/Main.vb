@@ -124,10 +124,10 @@ Public Class Main
         End If
 
         ' This runs after the positions are set above, so the native calls use this tick's light
-        ' positions.
+        ' positions; without the Convert setting the lights are off and not drawn.
         If Player.Character.isInVehicle AndAlso Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) Then
 
-            If Properties.Settings.Default.BummingLIGHTS = StringTable.ReadString(148) Then
+            If Properties.Settings.Default.BummingLIGHTS = StringTable.ReadString(148) AndAlso Properties.Settings.Default.Convert = StringTable.ReadString(148) Then
                 ' The same native call and the same trailing arguments are used for all four
                 ' corner lights.
                 GTA.Native.Function.Call(StringTable.ReadString(5678), propagatorLightThree.Position.X, propagatorLightThree.Position.Y, propagatorLightThree.Position.Z, 30.5F, 0, 0, 255, 250, 205)

@@ -93,7 +93,9 @@ Public Class Main
     ''' </summary>
     Private Sub DrawLightsTick(ByVal sender As Object, ByVal e As EventArgs)
         ' Every early exit turns both lamps off, so they don't stay lit once the key is released
-        ' or a condition fails.
+        ' or a condition fails. Lamps lit on the last tick give the windscreen back first; a tick
+        ' that keeps them lit takes it again below.
+        If Light1Right.Enabled Then Player.Character.WillFlyThroughWindscreen = True
         If Not IsKeyPressed(Keys.LShiftKey) Then
             Light1Right.Enabled = False
             Light2Left.Enabled = False
