@@ -85,7 +85,7 @@ Public Class SpawnDeloscript
                     DeloreanAutomatic.Speed = oldspeed
                     Native.Function.Call(AppCore.StringTable.ReadString(1496), Player.Character, DeloreanAutomatic)
 
-                    oldgrd = Player.Character.CurrentVehicle.Dirtyness
+                    Player.Character.CurrentVehicle.Dirtyness = oldgrd
 
                     ' Unlike the on-foot path, the second proof flag is False here.
                     DeloreanAutomatic.MakeProofTo(True, False, True, True, True)

@@ -186,7 +186,7 @@ Public Class HoverScript : Inherits Script
                 ' spawned 6 units up.
                 Dim m = World.CreateVehicle(CType(StringTable.ReadString(268), Model), Player.Character.Position + (Vector3.WorldUp * 6.0F))
 
-                If Exists(ped) Then
+                If Exists(ped) AndAlso Exists(m) Then
                     ped.Task.WarpIntoVehicle(m, VehicleSeat.RightFront)
                 End If
 

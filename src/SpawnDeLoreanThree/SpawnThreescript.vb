@@ -30,7 +30,7 @@ Public Class SpawnThreescript
 
                 If Exists(newModel) Then
 
-                    Native.Function.Call("SET_VEHICLE_DIRT_LEVEL", newModel, Player.Character.Heading)
+                    newModel.Heading = Player.Character.Heading
                     Native.Function.Call("SET_PED_INTO_VEHICLE", Player.Character, newModel)
                     ' Extras 1–4 are on and 5–6 off. The swap branch sets the same list, so keep
                     ' both in step.
@@ -66,7 +66,7 @@ Public Class SpawnThreescript
 
                 If Exists(vNew) Then
 
-                    Native.Function.Call("SET_VEHICLE_DIRT_LEVEL", vNew, Player.Character.Heading)
+                    vNew.Heading = Player.Character.Heading
                     vNew.Rotation = Player.Character.CurrentVehicle.Rotation
 
                     Script.Wait(1)
@@ -90,7 +90,7 @@ Public Class SpawnThreescript
                     vNew.Speed = vSpd
                     Native.Function.Call("SET_PED_INTO_VEHICLE", Player.Character, vNew)
 
-                    vDirt = Player.Character.CurrentVehicle.Dirtyness
+                    Player.Character.CurrentVehicle.Dirtyness = vDirt
                     vNew.MakeProofTo(True, False, True, True, True)
                     vNew.FreezePosition = False
                     Properties.Settings.Default.ReleadFusion = 0

@@ -1146,6 +1146,8 @@ Public Class TimeTravel
                     My.Settings.TimeTravel = 0
                     Wait(2300)
                     BattaryStorm = False
+                    Soundplayer.Stop()
+                    Player.Character.WillFlyThroughWindscreen = True
                     My.Settings.CleanUp = 1
                     Player.Character.CurrentVehicle.DoorLock = CType(0, GTA.DoorLock)
                     If My.Settings.TutorialMission = 1 Then
