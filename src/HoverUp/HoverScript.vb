@@ -65,12 +65,12 @@ Public Class HoverScript : Inherits Script
         ' DeloreanA is negated, so it is False exactly when the player is in the entry-268 model
         ' and CantGetOut is 0. This runs every 10 ms, and each tick overwrites the On_Air values
         ' that Hover assigns.
-        Dim DeloreanA As Boolean = Not (Player.Character.isInVehicle() AndAlso Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) AndAlso Properties.Settings.Default.CantGetOut = 0)
+        Dim DeloreanA As Boolean = Not (Player.Character.isInVehicle() AndAlso Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) AndAlso Properties.Settings.Default.CantGetOut = 0)
         If DeloreanA = False Then
             On_Air = True
         End If
 
-        Dim OwdVeh As Boolean = Not (Player.Character.isInVehicle() AndAlso Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(257), Model) AndAlso Properties.Settings.Default.CantGetOut = 0)
+        Dim OwdVeh As Boolean = Not (Player.Character.isInVehicle() AndAlso Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) AndAlso Properties.Settings.Default.CantGetOut = 0)
         If OwdVeh = False Then
             On_Air = False
         End If
@@ -87,7 +87,7 @@ Public Class HoverScript : Inherits Script
     Public Sub Hover()
         ' isInVehicle is tested first so that CurrentVehicle is only read while the player is in a
         ' car. This branch also needs On_Air, which OnTick keeps set.
-        Dim DeLorean1HoverOFF As Boolean = Player.Character.isInVehicle() AndAlso Properties.Settings.Default.CantGetOut = 0 AndAlso On_Air AndAlso Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) AndAlso Not Player.Character.CurrentVehicle.isUpsideDown
+        Dim DeLorean1HoverOFF As Boolean = Player.Character.isInVehicle() AndAlso Properties.Settings.Default.CantGetOut = 0 AndAlso On_Air AndAlso Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) AndAlso Not Player.Character.CurrentVehicle.isUpsideDown
 
         If DeLorean1HoverOFF Then
 
@@ -100,8 +100,8 @@ Public Class HoverScript : Inherits Script
             Dim j As Double = 0
             Do While j < 1
 
-                [Function].Call(StringTable.ReadString(1759), Player.Character.CurrentVehicle, 2, 1, 0 + j)
-                [Function].Call(StringTable.ReadString(1759), Player.Character.CurrentVehicle, 3, 1, 0 + j)
+                [Function].Call(StringTable.ReadString(1759), Player.Character.CurrentVehicle, 2, 1, j)
+                [Function].Call(StringTable.ReadString(1759), Player.Character.CurrentVehicle, 3, 1, j)
                 Wait(1)
                 Properties.Settings.Default.Convert = StringTable.ReadString(145)
                 Properties.Settings.Default.BummingLIGHTS = StringTable.ReadString(145)
@@ -118,7 +118,7 @@ Public Class HoverScript : Inherits Script
             Dim ped = Player.Character.CurrentVehicle.GetPedOnSeat(VehicleSeat.RightFront)
             ' The new car spawns 6 units above the player so it doesn't overlap the car that still
             ' exists at that moment.
-            Dim m = World.CreateVehicle(CType(StringTable.ReadString(257), Model), Player.Character.Position + (Vector3.WorldUp * 6.0F))
+            Dim m = World.CreateVehicle(StringTable.ReadString(257), Player.Character.Position + (Vector3.WorldUp * 6.0F))
 
             If Exists(m) Then
 
@@ -173,7 +173,7 @@ Public Class HoverScript : Inherits Script
 
         Else
 
-            Dim DeLorean2HoverOFF As Boolean = Player.Character.isInVehicle() AndAlso Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(257), Model) AndAlso Not Player.Character.CurrentVehicle.isUpsideDown
+            Dim DeLorean2HoverOFF As Boolean = Player.Character.isInVehicle() AndAlso Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) AndAlso Not Player.Character.CurrentVehicle.isUpsideDown
 
             If DeLorean2HoverOFF Then
 
@@ -184,7 +184,7 @@ Public Class HoverScript : Inherits Script
                 Dim ped = Player.Character.CurrentVehicle.GetPedOnSeat(VehicleSeat.RightFront)
                 ' This is the reverse swap, from the entry-257 model to the entry-268 model, again
                 ' spawned 6 units up.
-                Dim m = World.CreateVehicle(CType(StringTable.ReadString(268), Model), Player.Character.Position + (Vector3.WorldUp * 6.0F))
+                Dim m = World.CreateVehicle(StringTable.ReadString(268), Player.Character.Position + (Vector3.WorldUp * 6.0F))
 
                 If Exists(ped) AndAlso Exists(m) Then
                     ped.Task.WarpIntoVehicle(m, VehicleSeat.RightFront)

@@ -91,7 +91,7 @@ Public Class Main
         ' The corner lights also need the Convert setting to equal StringTable entry 148. In any
         ' other case the Else branch turns them off, so they never stay lit after the player
         ' leaves the car.
-        If Player.Character.isInVehicle AndAlso Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) AndAlso Properties.Settings.Default.Convert = StringTable.ReadString(148) Then
+        If Player.Character.isInVehicle AndAlso Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) AndAlso Properties.Settings.Default.Convert = StringTable.ReadString(148) Then
 
             propagatorLightThree.Enabled = True
             propagatorLightFour.Enabled = True
@@ -125,7 +125,7 @@ Public Class Main
 
         ' This runs after the positions are set above, so the native calls use this tick's light
         ' positions; without the Convert setting the lights are off and not drawn.
-        If Player.Character.isInVehicle AndAlso Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) Then
+        If Player.Character.isInVehicle AndAlso Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) Then
 
             If Properties.Settings.Default.BummingLIGHTS = StringTable.ReadString(148) AndAlso Properties.Settings.Default.Convert = StringTable.ReadString(148) Then
                 ' The same native call and the same trailing arguments are used for all four
@@ -147,7 +147,7 @@ Public Class Main
             Dim LightFiveOffset As Vector3
 
             If Player.Character.isInVehicle = True Then
-                If Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) Then
+                If Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) Then
 
                     propagatorLightOne.Enabled = True
                     propagatorLightTwo.Enabled = True

@@ -37,7 +37,7 @@ Public Class Menuscript : Inherits Script
 
 
     Private Sub drawText(sender As Object, e As GraphicsEventArgs)
-        e.Graphics.Scaling = CType(1, FontScaling)
+        e.Graphics.Scaling = FontScaling.ScreenUnits
         ' A nonzero TabMenuRC hides the overlay even while the menu is open.
         If Not InTabMenu OrElse Not Properties.Settings.Default.TabMenuRC = 0 Then
             Exit Sub

@@ -116,11 +116,11 @@ Public Class Controlscript : Inherits Script
 
 #Region "RCDelorean"
     Public Sub Radio_Control()
-        If FirstTimeBoolean AndAlso Not Player.Character.isInVehicle AndAlso Exists(Player.LastVehicle) AndAlso Player.LastVehicle.Model = CType("DeLorean", Model) AndAlso Not Exists(Me.RadioPed) AndAlso Properties.Settings.Default.Full = 1 AndAlso Not Game.isMultiplayer AndAlso Properties.Settings.Default.ReleadFusion = 1 Then
+        If FirstTimeBoolean AndAlso Not Player.Character.isInVehicle AndAlso Exists(Player.LastVehicle) AndAlso Player.LastVehicle.Model = "DeLorean" AndAlso Not Exists(Me.RadioPed) AndAlso Properties.Settings.Default.Full = 1 AndAlso Not Game.isMultiplayer AndAlso Properties.Settings.Default.ReleadFusion = 1 Then
             Properties.Settings.Default.RadioControl = 1
             Properties.Settings.Default.CantGetOut = 1
             Wait(100)
-            RadioPed = World.CreatePed(CType(AppCore.StringTable.ReadString(8285), Model), Player.Character.Position)
+            RadioPed = World.CreatePed(AppCore.StringTable.ReadString(8285), Player.Character.Position)
             If Exists(RadioPed) Then
                 Native.Function.Call("SET_ENTITY_INVINCIBLE", Player.Character, True)
                 RadioPed.Heading = Player.Character.Heading
@@ -144,10 +144,10 @@ Public Class Controlscript : Inherits Script
                 ' sets this back to True.
                 FirstTimeBoolean = False
             End If
-        ElseIf Player.Character.isInVehicle AndAlso Player.Character.CurrentVehicle.Model = CType("DeLorean", Model) AndAlso Exists(Me.RadioPed) AndAlso Properties.Settings.Default.Full = 1 AndAlso Not Game.isMultiplayer Then
+        ElseIf Player.Character.isInVehicle AndAlso Player.Character.CurrentVehicle.Model = "DeLorean" AndAlso Exists(Me.RadioPed) AndAlso Properties.Settings.Default.Full = 1 AndAlso Not Game.isMultiplayer Then
             Properties.Settings.Default.RadioControl = 0
             Properties.Settings.Default.CantGetOut = 0
-            Player.Character.CurrentVehicle.DoorLock = CType(0, DoorLock)
+            Player.Character.CurrentVehicle.DoorLock = DoorLock.None
             Wait(100)
             Native.Function.Call("TASK_LEAVE_VEHICLE", Player.Character, Me.RadioPed.Position.X, Me.RadioPed.Position.Y, Me.RadioPed.Position.Z)
             Player.Character.Heading = RadioPed.Heading
@@ -180,16 +180,16 @@ Public Class Controlscript : Inherits Script
         ' This is a two-stage speed check. At speed 31.5, 31.5 × 2.7 = 85.05 passes the first
         ' test. After 1.7 seconds the speed must still be at least about 32.6, since 32.6 × 2.7 =
         ' 88.02.
-        If Player.Character.isInVehicle AndAlso Player.Character.CurrentVehicle.Model = CType("DeLorean", Model) AndAlso Exists(Me.RadioPed) AndAlso Properties.Settings.Default.SparksAndFire = 1 AndAlso Player.Character.CurrentVehicle.Speed * 2.7 >= 85 AndAlso Properties.Settings.Default.ReleadFusion = 1 AndAlso Not Game.isMultiplayer Then
+        If Player.Character.isInVehicle AndAlso Player.Character.CurrentVehicle.Model = "DeLorean" AndAlso Exists(Me.RadioPed) AndAlso Properties.Settings.Default.SparksAndFire = 1 AndAlso Player.Character.CurrentVehicle.Speed * 2.7 >= 85 AndAlso Properties.Settings.Default.ReleadFusion = 1 AndAlso Not Game.isMultiplayer Then
             Wait(1700)
-            If Player.Character.isInVehicle AndAlso Player.Character.CurrentVehicle.Model = CType("DeLorean", Model) AndAlso Exists(Me.RadioPed) AndAlso Properties.Settings.Default.SparksAndFire = 1 AndAlso Player.Character.CurrentVehicle.Speed * 2.7 >= 88 Then
+            If Player.Character.isInVehicle AndAlso Player.Character.CurrentVehicle.Model = "DeLorean" AndAlso Exists(Me.RadioPed) AndAlso Properties.Settings.Default.SparksAndFire = 1 AndAlso Player.Character.CurrentVehicle.Speed * 2.7 >= 88 Then
                 ' CurrentVehicle is only assigned here, and RCDelorean_Tick and DeloreanTicker
                 ' both use it.
                 CurrentVehicle = Player.Character.CurrentVehicle
                 CurrentVehicle.isRequiredForMission = True
                 Dim sp As New SoundPlayer(AppCore.MediaResources.TimeTravel_time_travel)
                 sp.Play()
-                World.AddExplosion(Player.Character.CurrentVehicle.Position, CType(0, ExplosionType), 0, False, False, 0)
+                World.AddExplosion(Player.Character.CurrentVehicle.Position, ExplosionType.Default, 0, False, False, 0)
                 Native.Function.Call("SET_ENTITY_INVINCIBLE", CurrentVehicle, False)
                 CurrentVehicle.Visible = False
                 CurrentVehicle.EngineRunning = False
@@ -268,17 +268,17 @@ Public Class Controlscript : Inherits Script
             Dim p = New NAudio.Wave.DirectSoundOut()
             p.Init(channel)
             p.Play()
-            World.AddExplosion(CurrentVehicle.Position, CType(0, ExplosionType), 0, False, False, 1)
+            World.AddExplosion(CurrentVehicle.Position, ExplosionType.Default, 0, False, False, 1)
             Wait(500)
-            World.AddExplosion(CurrentVehicle.Position, CType(0, ExplosionType), 0, False, False, 0)
+            World.AddExplosion(CurrentVehicle.Position, ExplosionType.Default, 0, False, False, 0)
             Wait(500)
-            World.AddExplosion(CurrentVehicle.Position, CType(0, ExplosionType), 0, False, False, 0)
+            World.AddExplosion(CurrentVehicle.Position, ExplosionType.Default, 0, False, False, 0)
 
             Native.Function.Call("SET_ENTITY_INVINCIBLE", CurrentVehicle, True)
             CurrentVehicle.Dirtyness = 15
             CurrentVehicle.EngineRunning = True
             CurrentVehicle.InteriorLightOn = True
-            CurrentVehicle.DoorLock = CType(0, DoorLock)
+            CurrentVehicle.DoorLock = DoorLock.None
             CurrentVehicle.CanBeDamaged = True
             CurrentVehicle.EngineRunning = True
             CurrentVehicle.FreezePosition = False

@@ -42,7 +42,7 @@ Public Class Spawnonescript
         If Player.Character.isInVehicle = False Then
 
 
-            vehicle6 = World.CreateVehicle(CType(StringTable.ReadString(246), Model), Player.Character.Position)
+            vehicle6 = World.CreateVehicle(StringTable.ReadString(246), Player.Character.Position)
 
 
             ' Make sure the vehicle was successfully created.
@@ -81,12 +81,12 @@ Public Class Spawnonescript
                 Dim VehicleToDelete As GTA.Vehicle = Player.Character.CurrentVehicle
                 Dim VehiclePosition As Vector3 = Player.Character.CurrentVehicle.Position
                 Dim VehicleDirty As Single = Player.Character.CurrentVehicle.Dirtyness
-                ' Speed is held as a Double and converted back with CSng when it is applied to the
+                ' Speed is held as a Double and converted back to Single when it is applied to the
                 ' new vehicle.
                 Dim VehicleSpeed As Double = Player.Character.CurrentVehicle.Speed
 
                 ' Lets spawn the vehicle.
-                vehicle5 = World.CreateVehicle(CType(StringTable.ReadString(246), Model), Player.Character.Position)
+                vehicle5 = World.CreateVehicle(StringTable.ReadString(246), Player.Character.Position)
 
                 ' Make sure the vehicle was successfully created.
                 If Exists(vehicle5) Then
@@ -111,7 +111,7 @@ Public Class Spawnonescript
                     V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 4, True)
                     V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 5, False)
                     V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 6, False)
-                    vehicle5.Speed = CSng(VehicleSpeed)
+                    vehicle5.Speed = VehicleSpeed
 
                     ' Set our ped into the vehicle.
                     GTA.Native.Function.Call(StringTable.ReadString(1496), Player.Character, vehicle5)

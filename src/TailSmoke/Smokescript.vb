@@ -40,7 +40,7 @@ Public Class Smokescript
     End Sub
 
     Private Sub Smokescript_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Tick
-        If Player.Character.isInVehicle AndAlso (Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(246), Model) Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(257), Model) Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(281), Model) Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(292), Model)) _
+        If Player.Character.isInVehicle AndAlso (Player.Character.CurrentVehicle.Model = StringTable.ReadString(246) Or Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) Or Player.Character.CurrentVehicle.Model = StringTable.ReadString(281) Or Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) Or Player.Character.CurrentVehicle.Model = StringTable.ReadString(292)) _
             AndAlso Properties.Settings.Default.TailSmoke = 1 AndAlso Properties.Settings.Default.smoke2H = 0 Then
             ' The check on smoke2H = 0 means this is written once, not rewritten every tick.
             Properties.Settings.Default.smoke2H = 1
@@ -55,8 +55,8 @@ Public Class Smokescript
     ''' the second at 11.1 s.
     ''' </summary>
     Private Sub Smokescript_Tick1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Tick
-        If Player.Character.isInVehicle AndAlso (Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(246), Model) Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(257), Model) Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(281), Model) _
-                                                                                        Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(292), Model)) _
+        If Player.Character.isInVehicle AndAlso (Player.Character.CurrentVehicle.Model = StringTable.ReadString(246) Or Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) Or Player.Character.CurrentVehicle.Model = StringTable.ReadString(281) _
+                                                                                        Or Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) Or Player.Character.CurrentVehicle.Model = StringTable.ReadString(292)) _
                                                                                         AndAlso Properties.Settings.Default.TailSmoke = 1 Then
             jumpcar = Player.Character.CurrentVehicle
             Wait(1500)
@@ -120,8 +120,8 @@ Public Class Smokescript
     ''' keeps it from spawning again until Tick1 has removed them.
     ''' </summary>
     Private Sub Smokescript_Tick2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Tick
-        If Player.Character.isInVehicle AndAlso (Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(246), Model) Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(257), Model) Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) _
-                                                                                        Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(281), Model) Or Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(292), Model)) _
+        If Player.Character.isInVehicle AndAlso (Player.Character.CurrentVehicle.Model = StringTable.ReadString(246) Or Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) Or Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) _
+                                                                                        Or Player.Character.CurrentVehicle.Model = StringTable.ReadString(281) Or Player.Character.CurrentVehicle.Model = StringTable.ReadString(292)) _
                                                                                         AndAlso Properties.Settings.Default.TailSmoke = 1 AndAlso Not jumped Then
             jumped = True
             Dim car As Vehicle = Player.Character.CurrentVehicle

@@ -299,22 +299,22 @@ Public Class TimeTravel
         ' scaled; otherwise the key does nothing. The choice is kept in My.Settings.InstaCut, and
         ' the native call gets string 330 when turning off and 347 when turning on.
         If Instacut And Player.Character.isInVehicle() AndAlso
-            (Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(246), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(257), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(281), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(292), Model)) AndAlso
+            (Player.Character.CurrentVehicle.Model = StringTable.ReadString(246) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(281) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(292)) AndAlso
             My.Settings.RadioControl = 0 AndAlso Player.Character.CurrentVehicle.Speed * 2.7 < 80 Then
             Instacut = False
             GTA.Native.Function.Call(StringTable.ReadString(309), StringTable.ReadString(330))
             My.Settings.InstaCut = 0
         Else
             If Not Instacut And Player.Character.isInVehicle() AndAlso
-                (Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(246), Model) Or
-                 Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(257), Model) Or
-                 Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) Or
-                 Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(281), Model) Or
-                 Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(292), Model)) AndAlso
+                (Player.Character.CurrentVehicle.Model = StringTable.ReadString(246) Or
+                 Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) Or
+                 Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) Or
+                 Player.Character.CurrentVehicle.Model = StringTable.ReadString(281) Or
+                 Player.Character.CurrentVehicle.Model = StringTable.ReadString(292)) AndAlso
                 My.Settings.RadioControl = 0 AndAlso Player.Character.CurrentVehicle.Speed * 2.7 < 80 Then
                 Instacut = True
                 GTA.Native.Function.Call(StringTable.ReadString(309), StringTable.ReadString(347))
@@ -326,11 +326,11 @@ Public Class TimeTravel
         ' Entering the mode resets DigitPos to the first slot and starts the colon blink. Leaving
         ' it stops the blink and clears SparksAndFire and FenmeRelKITTTwinkle.
         If Player.Character.isInVehicle() AndAlso
-            (Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(246), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(257), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(281), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(292), Model)) Then
+            (Player.Character.CurrentVehicle.Model = StringTable.ReadString(246) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(281) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(292)) Then
             If TimeTravelMode Then
                 TimeTravelMode = False
                 TimBlink.Stop()
@@ -358,11 +358,11 @@ Public Class TimeTravel
     ''' </summary>
     Public Sub SetValue(num As String)
         If Player.Character.isInVehicle() AndAlso
-            (Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(246), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(257), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(281), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(292), Model)) Then
+            (Player.Character.CurrentVehicle.Model = StringTable.ReadString(246) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(281) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(292)) Then
             Select Case DigitPos
                 Case CInt(StringTable.ReadString(148))
                     iMonthT = num
@@ -411,19 +411,19 @@ Public Class TimeTravel
         ' CurrentVehicle is read only after isInVehicle has passed through AndAlso. The Or chain
         ' inside the parentheses does not short-circuit, so all five model reads run.
         If TimeTravelMode And Player.Character.isInVehicle() And FenmeRelKITTDayWeek AndAlso
-            (Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(246), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(257), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(281), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(292), Model)) Then
+            (Player.Character.CurrentVehicle.Model = StringTable.ReadString(246) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(281) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(292)) Then
             e.Graphics.Scaling = FontScaling.ScreenUnits
             ' Model 292 gets TrainPanel below, and every other allowed model gets PanelBackground.
             ' Both use the same rectangle.
-            If Player.Character.CurrentVehicle.Model <> CType(StringTable.ReadString(292), Model) Then
+            If Player.Character.CurrentVehicle.Model <> StringTable.ReadString(292) Then
                 rect = New RectangleF(0.78F, 0.36F, 0.21F, 0.19F)
                 e.Graphics.DrawSprite(PanelBackground, rect, Color.Transparent)
             End If
-            If Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(292), Model) Then
+            If Player.Character.CurrentVehicle.Model = StringTable.ReadString(292) Then
                 rect = New RectangleF(0.78F, 0.36F, 0.21F, 0.19F)
                 e.Graphics.DrawSprite(TrainPanel, rect, Color.Transparent)
             End If
@@ -929,11 +929,11 @@ Public Class TimeTravel
     End Sub
     Sub delorean_pressed_2(sender As Object, e As EventArgs) Handles MyBase.Tick
         If Player.Character.isInVehicle() And TimeTravelMode AndAlso
-            (Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(246), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(257), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(281), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(292), Model)) Then
+            (Player.Character.CurrentVehicle.Model = StringTable.ReadString(246) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(281) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(292)) Then
             ' Arming turns off flying through the windscreen, starts the sparks clip and sets door
             ' lock value 4. Disarm below restores the windscreen, stops the clip and sets lock 0.
             If Player.Character.isInVehicle() AndAlso Player.Character.CurrentVehicle.Speed * 2.7 >= 85 AndAlso Not BattaryStorm Then
@@ -950,7 +950,7 @@ Public Class TimeTravel
                 BattaryStorm = False
                 Soundplayer.Stop()
                 Player.Character.WillFlyThroughWindscreen = True
-                Player.Character.CurrentVehicle.DoorLock = CType(0, GTA.DoorLock)
+                Player.Character.CurrentVehicle.DoorLock = GTA.DoorLock.None
             End If
             ' In radio-control mode the entered parts are published to settings instead of
             ' jumping. TimeTravel_Tick requires RadioControl 0, so the two conditions exclude each
@@ -972,11 +972,11 @@ Public Class TimeTravel
     ''' </summary>
     Sub TimeTravel_Tick(sender As Object, e As EventArgs) Handles MyBase.Tick
         If Player.Character.isInVehicle() And TimeTravelMode AndAlso
-            (Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(246), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(257), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(281), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(292), Model)) AndAlso
+            (Player.Character.CurrentVehicle.Model = StringTable.ReadString(246) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(281) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(292)) AndAlso
             (Player.Character.CurrentVehicle.Speed * 2.7 >= 85 And My.Settings.ReleadFusion = 1) AndAlso
             My.Settings.RadioControl = 0 AndAlso Not Game.isMultiplayer Then
             If BattaryStorm = True Then
@@ -992,7 +992,7 @@ Public Class TimeTravel
                     My.Settings.CantGetOut = 1
                     DigitPos = 1
                     My.Computer.Audio.Play(MediaResources.TimeTravel_time_travel, AudioPlayMode.Background)
-                    World.AddExplosion(Player.Character.CurrentVehicle.Position, CType(0, ExplosionType),
+                    World.AddExplosion(Player.Character.CurrentVehicle.Position, ExplosionType.Default,
                                        0.0F,
                                        False, False, 0.0F)
                     ' LastDeparted must be captured before CurrentMonth, CurrentDay and
@@ -1029,7 +1029,7 @@ Public Class TimeTravel
                     Player.WantedLevel = 0
                     My.Settings.UnderScore = 0
                     My.Settings.TailSmoke = 1
-                    Player.Character.CurrentVehicle.DoorLock = CType(0, GTA.DoorLock)
+                    Player.Character.CurrentVehicle.DoorLock = GTA.DoorLock.None
                     If My.Settings.TutorialMission = 1 Then
                         My.Settings.TutorialTimeTravel = 1
                     End If
@@ -1041,14 +1041,14 @@ Public Class TimeTravel
                     My.Settings.TimeMinute = iMinute
                     DigitPos = 1
                     My.Computer.Audio.Play(MediaResources.TimeTravel_time_travel_cutscene, AudioPlayMode.Background)
-                    World.AddExplosion(Player.Character.CurrentVehicle.Position, CType(0, ExplosionType),
+                    World.AddExplosion(Player.Character.CurrentVehicle.Position, ExplosionType.Default,
                                        0.0F,
                                        False, False, 0.0F)
                     Player.Character.CurrentVehicle.EngineRunning = False
                     Player.Character.CurrentVehicle.PetrolTankHealth = 0
                     ' Speed is saved 3 units lower and restored when the car reappears. Example:
                     ' 40 resumes at 37.
-                    Dim oldspeed As Single = Player.Character.CurrentVehicle.Speed - CSng(3)
+                    Dim oldspeed As Single = Player.Character.CurrentVehicle.Speed - 3
                     Dim oldheading As Single = Player.Character.CurrentVehicle.Heading
                     Dim oldpos As Vector3 = Player.Character.CurrentVehicle.Position
                     ' The car is hidden, frozen and made undamageable for the sequence, and native
@@ -1072,7 +1072,7 @@ Public Class TimeTravel
                         fireOffset = New Vector3(0.7F, fireHeight, -0.6F)
                         fireGround = fireOffset.ToGround()
                         World.StartFire(Player.Character.CurrentVehicle.GetOffsetPosition(fireOffset))
-                        fireHeight = CSng(fireHeight + 0.5F)
+                        fireHeight = fireHeight + 0.5F
                     Loop While fireHeight <= 23
 
                     ' Delorean_PerFrameDrawing requires FenmeRelKITTDayWeek, so the dashboard stays
@@ -1121,15 +1121,15 @@ Public Class TimeTravel
                     Player.Character.CurrentVehicle.PetrolTankHealth = 0
                     My.Computer.Audio.Play(MediaResources.TimeTravel_reentry, AudioPlayMode.Background)
 
-                    World.AddExplosion(Player.Character.CurrentVehicle.Position, CType(0, ExplosionType),
+                    World.AddExplosion(Player.Character.CurrentVehicle.Position, ExplosionType.Default,
                                        0.0F,
                                        False, False, 0.0F)
                     Wait(500)
-                    World.AddExplosion(Player.Character.CurrentVehicle.Position, CType(0, ExplosionType),
+                    World.AddExplosion(Player.Character.CurrentVehicle.Position, ExplosionType.Default,
                                        0.0F,
                                        False, False, 0.0F)
                     Wait(500)
-                    World.AddExplosion(Player.Character.CurrentVehicle.Position, CType(0, ExplosionType),
+                    World.AddExplosion(Player.Character.CurrentVehicle.Position, ExplosionType.Default,
                                        0.0F,
                                        False, False, 0.0F)
                     GTA.Native.Function.Call(StringTable.ReadString(492), Player.Character.CurrentVehicle, True)
@@ -1149,7 +1149,7 @@ Public Class TimeTravel
                     Soundplayer.Stop()
                     Player.Character.WillFlyThroughWindscreen = True
                     My.Settings.CleanUp = 1
-                    Player.Character.CurrentVehicle.DoorLock = CType(0, GTA.DoorLock)
+                    Player.Character.CurrentVehicle.DoorLock = GTA.DoorLock.None
                     If My.Settings.TutorialMission = 1 Then
                         My.Settings.TutorialTimeTravel = 1
                     End If
@@ -1213,11 +1213,11 @@ Public Class TimeTravel
 
     Private Sub delorean_keys_pressed(sender As Object, e As GTA.KeyEventArgs) Handles MyBase.KeyDown
         If TimeTravelMode And Player.Character.isInVehicle() AndAlso
-            (Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(246), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(257), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(268), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(281), Model) Or
-             Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(292), Model)) Then
+            (Player.Character.CurrentVehicle.Model = StringTable.ReadString(246) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(281) Or
+             Player.Character.CurrentVehicle.Model = StringTable.ReadString(292)) Then
             Select Case e.Key
                 Case Keys.NumPad0
                     My.Computer.Audio.Play(MediaResources.TimeTravelClip01, AudioPlayMode.Background)

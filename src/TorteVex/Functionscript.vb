@@ -46,7 +46,7 @@ Public Class Functionscript
             If followwaypoint = True OrElse Game.isMultiplayer = True Then Exit Sub
             followwaypoint = True
         Else
-            If Not Player.Character.isInVehicle OrElse Player.Character.CurrentVehicle.Model <> CType(StringTable.ReadString(292), Model) Then Exit Sub
+            If Not Player.Character.isInVehicle OrElse Player.Character.CurrentVehicle.Model <> StringTable.ReadString(292) Then Exit Sub
             newcar3 = Player.Character.CurrentVehicle
             Dim Waypoint As Blip = Game.GetWaypoint()
             If Waypoint = Nothing Then
@@ -69,7 +69,7 @@ Public Class Functionscript
     Private Sub Lift()
         ' Only acts while the car is not on all wheels, and only in single player with CantGetOut
         ' at 0.
-        If Player.Character.isInVehicle AndAlso Player.Character.CurrentVehicle.Model = CType(StringTable.ReadString(292), Model) AndAlso Not Game.isMultiplayer _
+        If Player.Character.isInVehicle AndAlso Player.Character.CurrentVehicle.Model = StringTable.ReadString(292) AndAlso Not Game.isMultiplayer _
             AndAlso Properties.Settings.Default.CantGetOut = 0 AndAlso Player.Character.isAlive AndAlso Not Player.Character.CurrentVehicle.isOnAllWheels Then
             GROUND = World.GetGroundPosition(Player.Character.CurrentVehicle.Position, GroundType.Highest)
 

@@ -264,10 +264,10 @@ Public Class Tutscript
     Private Sub Play(ByVal music As String, ByVal gst1 As Integer)
         Dim a As String = "PLAY_MISSION_COMPLETE_AUDIO"
         Dim c As Parameter() = New Parameter(3) {}
-        c(0) = CType("END_CREDITS_SPACESHIP_ROCKETS", Parameter)
-        c(1) = CType(music, Parameter)
-        c(2) = CType(gst1, Parameter)
-        c(3) = CType(1, Parameter)
+        c(0) = "END_CREDITS_SPACESHIP_ROCKETS"
+        c(1) = music
+        c(2) = gst1
+        c(3) = 1
         Native.Function.Call(a, c)
 
     End Sub
