@@ -80,9 +80,7 @@ Public Class Docscript
             For i As Single = 2.7F To 23 Step 0.5F
 
                 Dim downRight As New Vector3(-0.7F, i, -0.6F)
-                Dim groundDownRight As Vector3 = downRight.ToGround()
                 Dim downLeft As New Vector3(0.7F, i, -0.6F)
-                Dim groundDownLeft As Vector3 = downLeft.ToGround()
 
                 World.StartFire(TestDelorean.GetOffsetPosition(downRight))
                 World.StartFire(TestDelorean.GetOffsetPosition(downLeft))
@@ -105,8 +103,6 @@ Public Class Docscript
             checkpoint.Visible = True
             checkpoint.Color = Color.Orange
 
-            Dim actual As Vector3 = checkpoint.Position.ToGround()
-
         End If
 
 
@@ -128,8 +124,6 @@ Public Class Docscript
             Script.Wait(2500)
 
             checkpoint.Visible = False
-            Dim gameDate As DateTime = World.CurrentDate
-            Dim laterDate As DateTime = gameDate.AddHours(3)
 
             Player.TeleportTo(PlayerStart)
             Player.Character.Heading = 358.09

@@ -29,8 +29,6 @@ Public Class Firescript
         ' Speed * 2.7 >= 85 passes from a speed of about 31.5 (85 / 2.7 ≈ 31.48).
         If Player.Character.isInVehicle AndAlso (Player.Character.CurrentVehicle.Model = AppCore.StringTable.ReadString(246) Or Player.Character.CurrentVehicle.Model = AppCore.StringTable.ReadString(257) Or Player.Character.CurrentVehicle.Model = AppCore.StringTable.ReadString(281) Or Player.Character.CurrentVehicle.Model = AppCore.StringTable.ReadString(292)) AndAlso Properties.Settings.Default.SparksAndFire = 1 AndAlso Player.Character.CurrentVehicle.Speed * 2.7 >= 85 Then
             CurVeh = Player.Character.CurrentVehicle
-            Dim VehPos As Vector3
-            VehPos = CurVeh.Position
             ' The x offsets of ±0.8 mirror each pair. One pair sits at y 1.17 with a last argument
             ' of 1.4, the other at y -1.4 with 1.5.
             leftleftFire = Native.Function.Call(Of Integer)(AppCore.StringTable.ReadString(1578), AppCore.StringTable.ReadString(1613), CurVeh, 0.8, 1.17, -0.5, -180.0, 90.0, 90.0, 1.4)

@@ -18,8 +18,7 @@ Public Class Valleyscript
     Private Sub PropsCheck_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Tick
         ' True if any of the five props is missing or the stored year is still its default "0";
         ' Not covers only the Exists group.
-        Dim checkResult As Boolean = Not (Exists(Depot) AndAlso Exists(Clocktower) AndAlso Exists(statler) AndAlso Exists(Cinema) AndAlso Exists(Lous)) OrElse Properties.Settings.Default.HuidgeJaar = "0"
-        Dim result As Boolean = checkResult
+        Dim result As Boolean = Not (Exists(Depot) AndAlso Exists(Clocktower) AndAlso Exists(statler) AndAlso Exists(Cinema) AndAlso Exists(Lous)) OrElse Properties.Settings.Default.HuidgeJaar = "0"
         If Not result Then
         End If
     End Sub

@@ -62,16 +62,14 @@ Public Class HoverScript : Inherits Script
 
     Private Sub OnTick(sender As Object, e As EventArgs) Handles Me.Tick
 
-        ' DeloreanA is negated, so it is False exactly when the player is in the entry-268 model
-        ' and CantGetOut is 0. This runs every 10 ms, and each tick overwrites the On_Air values
+        ' On_Air is set in the entry-268 model and cleared in the entry-257 model, both with
+        ' CantGetOut at 0. This runs every 10 ms, and each tick overwrites the On_Air values
         ' that Hover assigns.
-        Dim DeloreanA As Boolean = Not (Player.Character.isInVehicle() AndAlso Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) AndAlso Properties.Settings.Default.CantGetOut = 0)
-        If DeloreanA = False Then
+        If Player.Character.isInVehicle() AndAlso Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) AndAlso Properties.Settings.Default.CantGetOut = 0 Then
             On_Air = True
         End If
 
-        Dim OwdVeh As Boolean = Not (Player.Character.isInVehicle() AndAlso Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) AndAlso Properties.Settings.Default.CantGetOut = 0)
-        If OwdVeh = False Then
+        If Player.Character.isInVehicle() AndAlso Player.Character.CurrentVehicle.Model = StringTable.ReadString(257) AndAlso Properties.Settings.Default.CantGetOut = 0 Then
             On_Air = False
         End If
 
@@ -111,10 +109,8 @@ Public Class HoverScript : Inherits Script
             ' Speed, colour, dirt, engine health and passenger are read before the old car is
             ' deleted. Once it is gone, they can't be read.
             Dim Veh As Vehicle = Player.Character.CurrentVehicle
-            Dim Pos = Player.Character.CurrentVehicle.Position
             Dim mySpeed = Player.Character.CurrentVehicle.Speed
             Dim col = Player.Character.CurrentVehicle.Color
-            Dim dirtyness = Player.Character.CurrentVehicle.Dirtyness
             Dim ped = Player.Character.CurrentVehicle.GetPedOnSeat(VehicleSeat.RightFront)
             ' The new car spawns 6 units above the player so it doesn't overlap the car that still
             ' exists at that moment.
@@ -180,7 +176,6 @@ Public Class HoverScript : Inherits Script
                 Dim Veh As Vehicle = Player.Character.CurrentVehicle
                 Dim Pos = Player.Character.CurrentVehicle.Position
                 Dim mySpeed = Player.Character.CurrentVehicle.Speed
-                Dim dirtyness = Player.Character.CurrentVehicle.Dirtyness
                 Dim ped = Player.Character.CurrentVehicle.GetPedOnSeat(VehicleSeat.RightFront)
                 ' This is the reverse swap, from the entry-257 model to the entry-268 model, again
                 ' spawned 6 units up.

@@ -76,11 +76,11 @@ Public Class Controlscript : Inherits Script
         Year = Convert.ToInt32(Properties.Settings.Default.RCHour)
         ' Every departure adds one position and one heading, so these lists grow by one entry per
         ' trip.
-        Dim nieuwevehlist As Integer = VehList.Add(CurrentVehicle.Position)
-        Dim nieuweheadlist As Integer = HeadingList.Add(CurrentVehicle.Heading)
+        VehList.Add(CurrentVehicle.Position)
+        HeadingList.Add(CurrentVehicle.Heading)
         If Year <= 12 Then
             Wait(1)
-            Dim stringno As Integer = StringList.Add(Properties.Settings.Default.AllinOneRC & "RadioControl=1")
+            StringList.Add(Properties.Settings.Default.AllinOneRC & "RadioControl=1")
             If Not IO.File.Exists("TimeTravelFiles/RCCarsO.txt") Then
                 For Each RadioString As String In StringList
                     NIEUWESTRING = NIEUWESTRING & RadioString & vbNewLine
@@ -89,7 +89,7 @@ Public Class Controlscript : Inherits Script
             End If
         Else
             Wait(1)
-            Dim stringno As Integer = StringList.Add(Properties.Settings.Default.AllinOneRC & "RadioControl=4")
+            StringList.Add(Properties.Settings.Default.AllinOneRC & "RadioControl=4")
             If Not IO.File.Exists("TimeTravelFiles/RCCarsO.txt") Then
                 For Each RadioString As String In StringList
                     NIEUWESTRING = NIEUWESTRING & RadioString & vbNewLine
@@ -201,11 +201,9 @@ Public Class Controlscript : Inherits Script
                 Dim i As Single = 2.7
                 Do
                     FirePos = New Vector3(-0.7, i, -0.6)
-                    Dim groundPos1 = FirePos.ToGround()
-                    Dim fire1t = World.StartFire(CurrentVehicle.GetOffsetPosition(FirePos))
+                    World.StartFire(CurrentVehicle.GetOffsetPosition(FirePos))
                     FirePos = New Vector3(0.7, i, -0.6)
-                    Dim groundPos2 = FirePos.ToGround()
-                    Dim fire2t = World.StartFire(CurrentVehicle.GetOffsetPosition(FirePos))
+                    World.StartFire(CurrentVehicle.GetOffsetPosition(FirePos))
                     i = i + 0.5
                 Loop While i <= 23
 

@@ -33,8 +33,7 @@ Namespace ReFuel
         ' Full is set only for these two models, not in the other in-car branch.
         Properties.Settings.Default.Full = 1
 
-        Dim RefuleSound As Stream = AppCore.MediaResources.preload
-        Dim st = New SoundPlayer(RefuleSound)
+        Dim st = New SoundPlayer(AppCore.MediaResources.preload)
         st.Play()
         [Function].Call(AppCore.StringTable.ReadString(1827), v, 5)
         ' Holds this script for 3.4 seconds between the two calls on the same car.
@@ -53,8 +52,7 @@ Namespace ReFuel
         Properties.Settings.Default.ReleadFusion = 1
 
         ' Same flow as above but for three other models, with a different sound.
-        Dim RefuleSound As Stream = AppCore.MediaResources.MrFusion
-        Dim st = New System.Media.SoundPlayer(RefuleSound)
+        Dim st = New SoundPlayer(AppCore.MediaResources.MrFusion)
         st.Play()
         [Function].Call(AppCore.StringTable.ReadString(1827), v, 5)
         Wait(3400)
@@ -90,14 +88,11 @@ Namespace ReFuel
           ' Unlike the in-car refuel, Reloading and Full are left unchanged here.
           Properties.Settings.Default.ReleadFusion = 1
 
-          Dim v As Vehicle = closestveh
-
-          Dim RefuleSound As Stream = AppCore.MediaResources.preload
-          Dim st = New System.Media.SoundPlayer(RefuleSound)
+          Dim st = New SoundPlayer(AppCore.MediaResources.preload)
           st.Play()
-          [Function].Call(AppCore.StringTable.ReadString(1827), v, 5)
+          [Function].Call(AppCore.StringTable.ReadString(1827), closestveh, 5)
           Wait(3400)
-          [Function].Call(AppCore.StringTable.ReadString(8171), v, 5)
+          [Function].Call(AppCore.StringTable.ReadString(8171), closestveh, 5)
 
           Player.CanControlCharacter = True
 
@@ -122,14 +117,11 @@ Namespace ReFuel
 
           Properties.Settings.Default.ReleadFusion = 1
 
-          Dim v As Vehicle = closestveh2
-
-          Dim RefuleSound As Stream = AppCore.MediaResources.preload
-          Dim st = New System.Media.SoundPlayer(RefuleSound)
+          Dim st = New SoundPlayer(AppCore.MediaResources.preload)
           st.Play()
-          [Function].Call(AppCore.StringTable.ReadString(1827), v, 5)
+          [Function].Call(AppCore.StringTable.ReadString(1827), closestveh2, 5)
           Wait(3400)
-          [Function].Call(AppCore.StringTable.ReadString(8171), v, 5)
+          [Function].Call(AppCore.StringTable.ReadString(8171), closestveh2, 5)
           Player.CanControlCharacter = True
           full = False
 

@@ -45,9 +45,7 @@ Public Class Timescript
         ' One saved minute is added per 60000 ms of real time.
         Me.time = New GTA.Timer(60000, True)
         AddHandler Me.time.Tick, AddressOf time_Tick
-        Dim changetimee As Boolean
-        changetimee = File.Exists("LC_ANTHEM_DRIVE_MC.mp3")
-        If changetimee = True Then
+        If File.Exists("LC_ANTHEM_DRIVE_MC.mp3") Then
             Day_Month_Year = False
             truetime = False
             Variabl = True
@@ -68,20 +66,15 @@ Public Class Timescript
 
 
     Private Sub set_old_time(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Tick
-        Dim changetimee As Boolean
-        ' The comparison inverts the result, so the settings are parsed only when the file exists.
-        ' An unparsable value gives 0.
-        changetimee = File.Exists("LC_ANTHEM_DRIVE_MC.mp3") = False
-        If changetimee = False Then
+        ' The settings are parsed only when the file exists. An unparsable value gives 0.
+        If File.Exists("LC_ANTHEM_DRIVE_MC.mp3") Then
             Integer.TryParse(Properties.Settings.Default.TimeMinute, Global490)
             Integer.TryParse(Properties.Settings.Default.TimeHour, Global489)
         End If
 
         If Properties.Settings.Default.changetime = 1 Then
 
-            Dim changetimeecheck As Boolean
-            changetimeecheck = File.Exists("LC_ANTHEM_DRIVE_MC.mp3")
-            If changetimeecheck = True Then
+            If File.Exists("LC_ANTHEM_DRIVE_MC.mp3") Then
                 ' The parsed hour and minute are copied into the running clock only on a
                 ' changetime request, which is then cleared so it loads once.
                 Global78 = Global489
@@ -209,13 +202,12 @@ Public Class Timescript
     End Sub
 
     Private Sub Play(ByVal music As String, ByVal gst1 As Integer)
-        Dim a As String = "PLAY_MISSION_COMPLETE_AUDIO"
         Dim c As Parameter() = New Parameter(3) {}
         c(0) = "END_CREDITS_SPACESHIP_ROCKETS"
         c(1) = music
         c(2) = gst1
         c(3) = 1
-        Native.Function.Call(a, c)
+        Native.Function.Call("PLAY_MISSION_COMPLETE_AUDIO", c)
 
     End Sub
 

@@ -22,7 +22,6 @@ Public Class Sparkscript
     Private Sub FlameFX(sender As Object, e As EventArgs) Handles MyBase.Tick
         Dim pos As Vector3
         Dim i As Short
-        Dim vehPos As Vector3
 
         ' Effects need the player in one of the six listed models, both settings equal to 1, and
         ' Speed times 2.7 of at least 85, so a Speed of about 31.5 or more.
@@ -70,7 +69,6 @@ Public Class Sparkscript
             myFX3 = [Function].Call(Of Integer)(AppCore.StringTable.ReadString(1578), AppCore.StringTable.ReadString(5332), CurVeh, 0.8, 1.0, 0.35, -90.0, 90.0, 90.0, 1.0)
             myFX4 = [Function].Call(Of Integer)(AppCore.StringTable.ReadString(1578), AppCore.StringTable.ReadString(5332), CurVeh, -0.8, 1.0, 0.35, -90.0, 90.0, 90.0, 1.0)
             If CurVeh.Speed * 2.7 >= 85 Then
-                vehPos = CurVeh.Position
                 myFX9 = [Function].Call(Of Integer)(AppCore.StringTable.ReadString(1578), AppCore.StringTable.ReadString(5375), CurVeh, 0, 2.6, 0, 0, 0, 0, 6.0)
                 [Function].Call(AppCore.StringTable.ReadString(1654), myFX1)
                 [Function].Call(AppCore.StringTable.ReadString(1654), myFX2)

@@ -846,83 +846,57 @@ Public Class TimeTravel
     ''' </summary>
     Private Sub DelorianDayThing_PerFrameDrawing(sender As Object, e As GraphicsEventArgs) Handles Me.PerFrameDrawing
         If ShowLastDeparted = False Then
-            Dim HUDPU = New RectangleF()
             PosX = 0.79F
             PosY = 0.509F
-            HUDPU = New RectangleF(PosX, PosY, 0.01F, 0.022F)
-            e.Graphics.DrawSprite(BlankDigit, HUDPU, Color.Goldenrod)
+            e.Graphics.DrawSprite(BlankDigit, New RectangleF(PosX, PosY, 0.01F, 0.022F), Color.Goldenrod)
 
-            Dim HUDNU = New RectangleF()
             PosX = 0.7996F
             PosY = 0.509F
-            HUDNU = New RectangleF(PosX, PosY, 0.01F, 0.022F)
-            e.Graphics.DrawSprite(BlankDigit, HUDNU, Color.Goldenrod)
+            e.Graphics.DrawSprite(BlankDigit, New RectangleF(PosX, PosY, 0.01F, 0.022F), Color.Goldenrod)
 
-            Dim HUDNN2 = New RectangleF()
             PosX = 0.8096F
             PosY = 0.509F
-            HUDNN2 = New RectangleF(PosX, PosY, 0.01F, 0.022F)
-            e.Graphics.DrawSprite(BlankDigit, HUDNN2, Color.Goldenrod)
+            e.Graphics.DrawSprite(BlankDigit, New RectangleF(PosX, PosY, 0.01F, 0.022F), Color.Goldenrod)
 
-            Dim HUDNN3 = New RectangleF()
             PosX = 0.8346F
             PosY = 0.509F
-            HUDNN3 = New RectangleF(PosX, PosY, 0.01F, 0.022F)
-            e.Graphics.DrawSprite(BlankDigit, HUDNN3, Color.Goldenrod)
+            e.Graphics.DrawSprite(BlankDigit, New RectangleF(PosX, PosY, 0.01F, 0.022F), Color.Goldenrod)
 
-            Dim HUDNN4 = New RectangleF()
             PosX = 0.8446F
             PosY = 0.509F
-            HUDNN4 = New RectangleF(PosX, PosY, 0.01F, 0.022F)
-            e.Graphics.DrawSprite(BlankDigit, HUDNN4, Color.Goldenrod)
+            e.Graphics.DrawSprite(BlankDigit, New RectangleF(PosX, PosY, 0.01F, 0.022F), Color.Goldenrod)
 
-            Dim HUDNN5 = New RectangleF()
             PosX = 0.865F
             PosY = 0.509F
-            HUDNN5 = New RectangleF(PosX, PosY, 0.01F, 0.022F)
-            e.Graphics.DrawSprite(BlankDigit, HUDNN5, Color.Goldenrod)
+            e.Graphics.DrawSprite(BlankDigit, New RectangleF(PosX, PosY, 0.01F, 0.022F), Color.Goldenrod)
 
-            Dim HUDNN6 = New RectangleF()
             PosX = 0.877F
             PosY = 0.509F
-            HUDNN6 = New RectangleF(PosX, PosY, 0.01F, 0.022F)
-            e.Graphics.DrawSprite(BlankDigit, HUDNN6, Color.Goldenrod)
+            e.Graphics.DrawSprite(BlankDigit, New RectangleF(PosX, PosY, 0.01F, 0.022F), Color.Goldenrod)
 
-            Dim HUDNN7 = New RectangleF()
             PosX = 0.889F
             PosY = 0.509F
-            HUDNN7 = New RectangleF(PosX, PosY, 0.01F, 0.022F)
-            e.Graphics.DrawSprite(BlankDigit, HUDNN7, Color.Goldenrod)
+            e.Graphics.DrawSprite(BlankDigit, New RectangleF(PosX, PosY, 0.01F, 0.022F), Color.Goldenrod)
 
-            Dim HUDNN8 = New RectangleF()
             PosX = 0.902F
             PosY = 0.509F
-            HUDNN8 = New RectangleF(PosX, PosY, 0.01F, 0.022F)
-            e.Graphics.DrawSprite(BlankDigit, HUDNN8, Color.Goldenrod)
+            e.Graphics.DrawSprite(BlankDigit, New RectangleF(PosX, PosY, 0.01F, 0.022F), Color.Goldenrod)
 
-            Dim HUDNN9 = New RectangleF()
             PosX = 0.929F
             PosY = 0.509F
-            HUDNN9 = New RectangleF(PosX, PosY, 0.01F, 0.022F)
-            e.Graphics.DrawSprite(BlankDigit, HUDNN9, Color.Goldenrod)
+            e.Graphics.DrawSprite(BlankDigit, New RectangleF(PosX, PosY, 0.01F, 0.022F), Color.Goldenrod)
 
-            Dim HUDNN10 = New RectangleF()
             PosX = 0.939F
             PosY = 0.509F
-            HUDNN10 = New RectangleF(PosX, PosY, 0.01F, 0.022F)
-            e.Graphics.DrawSprite(BlankDigit, HUDNN10, Color.Goldenrod)
+            e.Graphics.DrawSprite(BlankDigit, New RectangleF(PosX, PosY, 0.01F, 0.022F), Color.Goldenrod)
 
-            Dim HUDNN11 = New RectangleF()
             PosX = 0.9625F
             PosY = 0.509F
-            HUDNN11 = New RectangleF(PosX, PosY, 0.01F, 0.022F)
-            e.Graphics.DrawSprite(BlankDigit, HUDNN11, Color.Goldenrod)
+            e.Graphics.DrawSprite(BlankDigit, New RectangleF(PosX, PosY, 0.01F, 0.022F), Color.Goldenrod)
 
-            Dim HUDNN12 = New RectangleF()
             PosX = 0.9725F
             PosY = 0.509F
-            HUDNN12 = New RectangleF(PosX, PosY, 0.01F, 0.022F)
-            e.Graphics.DrawSprite(BlankDigit, HUDNN12, Color.Goldenrod)
+            e.Graphics.DrawSprite(BlankDigit, New RectangleF(PosX, PosY, 0.01F, 0.022F), Color.Goldenrod)
         End If
 
 
@@ -1067,10 +1041,8 @@ Public Class TimeTravel
                     ' axis. ExtinguishFire clears them within 500 of the player after the fade.
                     Do
                         Dim fireOffset As Vector3 = New Vector3(-0.7F, fireHeight, -0.6F)
-                        Dim fireGround As Vector3 = fireOffset.ToGround()
                         World.StartFire(Player.Character.CurrentVehicle.GetOffsetPosition(fireOffset))
                         fireOffset = New Vector3(0.7F, fireHeight, -0.6F)
-                        fireGround = fireOffset.ToGround()
                         World.StartFire(Player.Character.CurrentVehicle.GetOffsetPosition(fireOffset))
                         fireHeight = fireHeight + 0.5F
                     Loop While fireHeight <= 23

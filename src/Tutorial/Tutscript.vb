@@ -262,13 +262,12 @@ Public Class Tutscript
     ''' afterwards so hints don't overwrite each other.
     ''' </summary>
     Private Sub Play(ByVal music As String, ByVal gst1 As Integer)
-        Dim a As String = "PLAY_MISSION_COMPLETE_AUDIO"
         Dim c As Parameter() = New Parameter(3) {}
         c(0) = "END_CREDITS_SPACESHIP_ROCKETS"
         c(1) = music
         c(2) = gst1
         c(3) = 1
-        Native.Function.Call(a, c)
+        Native.Function.Call("PLAY_MISSION_COMPLETE_AUDIO", c)
 
     End Sub
 

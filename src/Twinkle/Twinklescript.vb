@@ -12,7 +12,6 @@ Public Class Twinklescript
     Public sound As New SoundPlayer
 
     Private Sub Twinklescript_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Tick
-        Dim CarSound As New System.Media.SoundPlayer(AppCore.MediaResources.Knight_Rider___Kitt_Scanner_Sound)
         'Kitt Sound
 
         If My.Settings.FenmeRelKITTTwinkle = 1 AndAlso Player.Character.isInVehicle AndAlso Player.Character.CurrentVehicle.Model = 292 AndAlso Player.Character.CurrentVehicle.Speed * 2.7 <= 84 Then
