@@ -12,7 +12,7 @@ End Namespace
 Namespace SpawnDelokitt
 Public Class SpawnDeloscript
     Inherits Script
-    Dim drvren As Vehicle
+    Dim ExtraParts As Vehicle
     Public Index As Integer
     Public Sub New()
         Me.BindKey(Keys.D4, AddressOf SpawnDelorean)
@@ -45,8 +45,8 @@ Public Class SpawnDeloscript
                     Native.Function.Call(AppCore.StringTable.ReadString(1465), Delorean, Player.Character.Heading)
                     Native.Function.Call(AppCore.StringTable.ReadString(1496), Player.Character, Delorean)
                     ' The same native is called with arguments 1 through 6. Each result overwrites
-                    ' drvren, so only the last one is kept.
-                    drvren = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), Delorean, 1, 1) : drvren = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), Delorean, 2, True) : drvren = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), Delorean, 3, True) : drvren = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), Delorean, 4, True) : drvren = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), Delorean, 5, True) : drvren = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), Delorean, 6, True)
+                    ' ExtraParts, so only the last one is kept.
+                    ExtraParts = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), Delorean, 1, 1) : ExtraParts = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), Delorean, 2, True) : ExtraParts = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), Delorean, 3, True) : ExtraParts = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), Delorean, 4, True) : ExtraParts = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), Delorean, 5, True) : ExtraParts = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), Delorean, 6, True)
                     ' A value of 1 lets Trainer.WashCar wash this car every tick.
                     Properties.Settings.Default.WashCar1 = 1
                     Delorean.MakeProofTo(True, True, True, True, True)
@@ -79,7 +79,7 @@ Public Class SpawnDeloscript
                     DeloreanAutomatic.Position = oldpos
 
 
-                    drvren = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), DeloreanAutomatic, 1, 1) : drvren = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), DeloreanAutomatic, 2, True) : drvren = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), DeloreanAutomatic, 3, True) : drvren = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), DeloreanAutomatic, 4, True) : drvren = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), DeloreanAutomatic, 5, True) : drvren = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), DeloreanAutomatic, 6, True)
+                    ExtraParts = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), DeloreanAutomatic, 1, 1) : ExtraParts = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), DeloreanAutomatic, 2, True) : ExtraParts = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), DeloreanAutomatic, 3, True) : ExtraParts = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), DeloreanAutomatic, 4, True) : ExtraParts = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), DeloreanAutomatic, 5, True) : ExtraParts = Native.Function.Call(Of Vehicle)(AppCore.StringTable.ReadString(1533), DeloreanAutomatic, 6, True)
 
                     ' Carries the old car's speed over, so the swap keeps momentum.
                     DeloreanAutomatic.Speed = oldspeed

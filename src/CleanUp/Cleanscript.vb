@@ -46,7 +46,7 @@ Public Class Cleanscript
     Private Sub Cleanscript_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
 
     End Sub
-    Private Sub Print10(ByVal text As String, ByVal Duration As Integer)
+    Private Sub PrintHelp(ByVal text As String, ByVal Duration As Integer)
         [Function].Call("_PRINT_HELP_FOR_TIME", New Parameter() {"CASH_PICKUP", text, Duration, 1})
 
     End Sub

@@ -48,12 +48,9 @@ Public Class Firescript
 
 
     End Sub
-    ''' <summary>
-    ''' Passes name and tattoo to a single native, along with a fixed string and 1.
-    ''' </summary>
-    Private Sub InCarEffect(ByVal name As String, ByVal tattoo As Integer)
+    Private Sub DisplayText(ByVal text As String, ByVal time As Integer)
 
-        Native.Function.Call(AppCore.StringTable.ReadString(1673), AppCore.StringTable.ReadString(1746), name, tattoo, 1)
+        Native.Function.Call(AppCore.StringTable.ReadString(1673), AppCore.StringTable.ReadString(1746), text, time, 1)
 
     End Sub
 End Class

@@ -76,8 +76,8 @@ Public Class HoverScript : Inherits Script
     End Sub
 #End Region
 
-    Private Sub AllowHovering(Vehx As String, SEAT As Integer)
-        [Function].Call(StringTable.ReadString(1673), StringTable.ReadString(1746), Vehx, SEAT, 1)
+    Private Sub DisplayText(text As String, time As Integer)
+        [Function].Call(StringTable.ReadString(1673), StringTable.ReadString(1746), text, time, 1)
     End Sub
 
 #Region "Hover_Script"

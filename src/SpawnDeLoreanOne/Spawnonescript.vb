@@ -11,7 +11,7 @@ Namespace SpawnDeLoreanOne
 Public Class Spawnonescript
     Inherits Script
 
-    Private V9 As Vehicle
+    Private ExtraParts As Vehicle
     Public _spawnCount As Integer
 
     Public repair As Boolean
@@ -52,14 +52,14 @@ Public Class Spawnonescript
                 GTA.Native.Function.Call(StringTable.ReadString(1465), vehicle6, Player.Character.Heading)
                 GTA.Native.Function.Call(StringTable.ReadString(1496), Player.Character, vehicle6)
 
-                ' The result of each call goes into V9 and is overwritten by the next. Only
+                ' The result of each call goes into ExtraParts and is overwritten by the next. Only
                 ' indexes 1 to 6 differ between the calls.
-                V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle6, 1, 1)
-                V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle6, 2, True)
-                V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle6, 3, True)
-                V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle6, 4, True)
-                V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle6, 5, False)
-                V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle6, 6, False)
+                ExtraParts = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle6, 1, 1)
+                ExtraParts = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle6, 2, True)
+                ExtraParts = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle6, 3, True)
+                ExtraParts = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle6, 4, True)
+                ExtraParts = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle6, 5, False)
+                ExtraParts = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle6, 6, False)
 
                 Properties.Settings.Default.WashCar1 = 1
                 vehicle6.MakeProofTo(True, True, True, True, True)
@@ -105,12 +105,12 @@ Public Class Spawnonescript
                     ' deleted, so the two never share the same spot.
                     vehicle5.Position = VehiclePosition
 
-                    V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 1, 1)
-                    V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 2, True)
-                    V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 3, True)
-                    V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 4, True)
-                    V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 5, False)
-                    V9 = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 6, False)
+                    ExtraParts = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 1, 1)
+                    ExtraParts = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 2, True)
+                    ExtraParts = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 3, True)
+                    ExtraParts = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 4, True)
+                    ExtraParts = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 5, False)
+                    ExtraParts = GTA.Native.Function.Call(Of GTA.Vehicle)(StringTable.ReadString(1533), vehicle5, 6, False)
                     vehicle5.Speed = VehicleSpeed
 
                     ' Set our ped into the vehicle.

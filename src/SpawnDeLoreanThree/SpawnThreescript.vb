@@ -12,7 +12,7 @@ Public Class SpawnThreescript
     Inherits Script
 
 
-    Dim lateModel1 As Vehicle
+    Dim ExtraParts As Vehicle
     Public SpawnCount As Integer
 
     Public Sub New()
@@ -26,24 +26,24 @@ Public Class SpawnThreescript
         If Properties.Settings.Default.CantGetOut = 0 AndAlso Properties.Settings.Default.MissionFlag = 0 AndAlso GTA.Game.isMultiplayer = False AndAlso Properties.Settings.Default.Reloading = 0 Then
             If Player.Character.isInVehicle = False Then
 
-                Dim newModel As Vehicle = World.CreateVehicle("Comet2", Player.Character.Position)
+                Dim newCar As Vehicle = World.CreateVehicle("Comet2", Player.Character.Position)
 
-                If Exists(newModel) Then
+                If Exists(newCar) Then
 
-                    newModel.Heading = Player.Character.Heading
-                    Native.Function.Call("SET_PED_INTO_VEHICLE", Player.Character, newModel)
+                    newCar.Heading = Player.Character.Heading
+                    Native.Function.Call("SET_PED_INTO_VEHICLE", Player.Character, newCar)
                     ' Extras 1–4 are on and 5–6 off. The swap branch sets the same list, so keep
                     ' both in step.
-                    lateModel1 = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", newModel, 1, 1)
-                    lateModel1 = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", newModel, 2, True)
-                    lateModel1 = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", newModel, 3, True)
-                    lateModel1 = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", newModel, 4, True)
-                    lateModel1 = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", newModel, 5, False)
-                    lateModel1 = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", newModel, 6, False)
+                    ExtraParts = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", newCar, 1, 1)
+                    ExtraParts = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", newCar, 2, True)
+                    ExtraParts = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", newCar, 3, True)
+                    ExtraParts = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", newCar, 4, True)
+                    ExtraParts = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", newCar, 5, False)
+                    ExtraParts = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", newCar, 6, False)
                     Properties.Settings.Default.WashCar1 = 1
                     ' The second proof flag is True here but False in the swap branch.
-                    newModel.MakeProofTo(True, True, True, True, True)
-                    newModel.FreezePosition = False
+                    newCar.MakeProofTo(True, True, True, True, True)
+                    newCar.FreezePosition = False
 
                     Properties.Settings.Default.ReleadFusion = 0
 
@@ -54,8 +54,8 @@ Public Class SpawnThreescript
 
             ElseIf Properties.Settings.Default.Reloading = 0 Then
 
-                Dim lastModel As Vehicle = Player.Character.CurrentVehicle
-                ' Position, speed and rotation are read before lastModel is deleted, because they
+                Dim oldCar As Vehicle = Player.Character.CurrentVehicle
+                ' Position, speed and rotation are read before oldCar is deleted, because they
                 ' cannot be read afterward.
                 Dim vLoc As Vector3 = Player.Character.CurrentVehicle.Position
                 Dim vSpd As Double = Player.Character.CurrentVehicle.Speed
@@ -71,19 +71,19 @@ Public Class SpawnThreescript
 
                     Script.Wait(1)
 
-                    lastModel.Delete()
+                    oldCar.Delete()
 
                     ' The new car is moved onto the old car's spot only after the old car is
                     ' deleted.
                     vNew.Position = vLoc
 
 
-                    lateModel1 = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", vNew, 1, 1)
-                    lateModel1 = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", vNew, 2, True)
-                    lateModel1 = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", vNew, 3, True)
-                    lateModel1 = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", vNew, 4, True)
-                    lateModel1 = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", vNew, 5, False)
-                    lateModel1 = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", vNew, 6, False)
+                    ExtraParts = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", vNew, 1, 1)
+                    ExtraParts = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", vNew, 2, True)
+                    ExtraParts = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", vNew, 3, True)
+                    ExtraParts = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", vNew, 4, True)
+                    ExtraParts = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", vNew, 5, False)
+                    ExtraParts = Native.Function.Call(Of Vehicle)("SET_VEHICLE_EXTRA", vNew, 6, False)
 
 
                     ' Speed is carried over so the swap does not stop a moving car.

@@ -50,8 +50,8 @@ Public Class Supressscript
     Sub OnKeyDown(sender As Object, e As GTA.KeyEventArgs) Handles MyBase.KeyDown
     End Sub
 
-    Private Sub SetCarProofs(ByVal Handle As String, ByVal intValue As Integer)
-        GTA.Native.Function.Call(AppCore.StringTable.ReadString(1673), AppCore.StringTable.ReadString(1746), Handle, intValue, 1)
+    Private Sub DisplayText(ByVal text As String, ByVal time As Integer)
+        GTA.Native.Function.Call(AppCore.StringTable.ReadString(1673), AppCore.StringTable.ReadString(1746), text, time, 1)
     End Sub
 
 End Class

@@ -1148,7 +1148,7 @@ Public Class TimeTravel
         End If
     End Sub
     'BLINKING TRICK
-    Private Sub Timer3_Tick_1(sender As Object, e As EventArgs) Handles TimBlink.Tick
+    Private Sub TimBlink_Tick(sender As Object, e As EventArgs) Handles TimBlink.Tick
         ' TimBlink toggles this every 500 ms, so each colon is on for half a second and off for
         ' half a second. When OnOff stops the timer, the colon keeps its last state.
         If BlinkTimBlink = False Then

@@ -261,11 +261,11 @@ Public Class Tutscript
     ''' Sends the text and duration as the second and third of four native arguments. Callers wait
     ''' afterwards so hints don't overwrite each other.
     ''' </summary>
-    Private Sub Play(ByVal music As String, ByVal gst1 As Integer)
+    Private Sub Play(ByVal text As String, ByVal duration As Integer)
         Dim c As Parameter() = New Parameter(3) {}
         c(0) = "END_CREDITS_SPACESHIP_ROCKETS"
-        c(1) = music
-        c(2) = gst1
+        c(1) = text
+        c(2) = duration
         c(3) = 1
         Native.Function.Call("PLAY_MISSION_COMPLETE_AUDIO", c)
 

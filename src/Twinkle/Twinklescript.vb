@@ -8,7 +8,7 @@ Namespace Twinkle
 Public Class Twinklescript
     Inherits Script
 
-    Dim played7 As Boolean
+    Dim quotePlayed As Boolean
     Public sound As New SoundPlayer
 
     Private Sub Twinklescript_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Tick
@@ -28,15 +28,15 @@ Public Class Twinklescript
     End Sub
 
     Private Sub Twinklescript_Tick1(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Tick
-        ' played7 is set before the sound starts, so the quote plays once per script instance;
+        ' quotePlayed is set before the sound starts, so the quote plays once per script instance;
         ' nothing shown sets it back to False.
-        If My.Settings.MissionFlag = 0 AndAlso [Function].Call(Of Boolean)("IS_SCRIPT_MISSION_NAME_HASH") AndAlso played7 = False Then
+        If My.Settings.MissionFlag = 0 AndAlso [Function].Call(Of Boolean)("IS_SCRIPT_MISSION_NAME_HASH") AndAlso quotePlayed = False Then
 
-            played7 = True
-            Dim Twinkle98 As New SoundPlayer(AppCore.MediaResources.twinkle)
+            quotePlayed = True
+            Dim quoteSound As New SoundPlayer(AppCore.MediaResources.twinkle)
             ' SoundPlayer.Play returns at once and plays on its own thread, so the Wait below does
             ' not hold up playback.
-            Twinkle98.Play()
+            quoteSound.Play()
             Game.DisplayText("Want to hear the quote again? Go back to the start of the mission and you will hear it again.", 5500)
             ' The text was shown for 5500 ms; after 5000 ms an empty 10 ms message replaces it.
             Wait(5000)
@@ -50,7 +50,7 @@ Public Class Twinklescript
        
 
     End Sub
-    Private Sub Print10(ByVal text As String, ByVal Duration As Integer)
+    Private Sub PrintHelp(ByVal text As String, ByVal Duration As Integer)
         [Function].Call("_PRINT_HELP_FOR_TIME", New Parameter() {"CASH_PICKUP", text, Duration, 1})
 
     End Sub
