@@ -129,10 +129,7 @@ Public Class Docscript
             Player.Character.Heading = 358.09
 
             ' A ped left from an earlier start is deleted so repeats don't stack duplicates.
-            If Exists(DocBrown) = False Then
-            Else : DocBrown.Delete()
-
-            End If
+            If Exists(DocBrown) Then DocBrown.Delete()
 
             Script.Wait(10)
 

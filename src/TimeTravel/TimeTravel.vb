@@ -194,10 +194,7 @@ Public Class TimeTravel
             FixNeeded = False
         End If
         If My.Settings.ReleadFusion = 0 AndAlso Player.Character.isInVehicle() AndAlso Player.Character.CurrentVehicle.Speed * 2.7 >= 88 AndAlso isKeyPressed(Keys.Subtract) Then
-            If SubtractArmed = True Then
-            Else
-                SubtractArmed = True
-            End If
+            SubtractArmed = True
         End If
         ' Publishes the present-date string each tick in the layout described at CurData.
         My.Settings.CurData = CurData()
@@ -1247,43 +1244,31 @@ Public Class TimeTravel
                                 End If
                                 ' Each CInt throws unless the slot holds digits. A month above 12
                                 ' becomes the string that maps to the Dec texture.
-                                If CInt(iMonth) <= 12 Then
-
-                                Else
+                                If CInt(iMonth) > 12 Then
                                     iMonth = StringTable.ReadString(133)
                                 End If
                                 ' These seven strings map to the Jan, Mar, May, Jul, Aug, Oct and
                                 ' Dec textures, the 31-day months. February below is capped at 28
                                 ' in every year, and April, June, September and November at 30.
                                 If iMonth = StringTable.ReadString(1) Or iMonth = StringTable.ReadString(25) Or iMonth = StringTable.ReadString(49) Or iMonth = StringTable.ReadString(73) Or iMonth = StringTable.ReadString(85) Or iMonth = StringTable.ReadString(109) Or iMonth = StringTable.ReadString(133) Then
-                                    If CInt(iDay) <= 31 Then
-
-                                    Else
+                                    If CInt(iDay) > 31 Then
                                         iDay = StringTable.ReadString(362)
                                     End If
                                 End If
                                 If iMonth = StringTable.ReadString(13) Then
-                                    If CInt(iDay) <= 28 Then
-
-                                    Else
+                                    If CInt(iDay) > 28 Then
                                         iDay = StringTable.ReadString(367)
                                     End If
                                 End If
                                 If iMonth = StringTable.ReadString(37) Or iMonth = StringTable.ReadString(61) Or iMonth = StringTable.ReadString(97) Or iMonth = StringTable.ReadString(121) Then
-                                    If CInt(iDay) <= 30 Then
-
-                                    Else
+                                    If CInt(iDay) > 30 Then
                                         iDay = StringTable.ReadString(372)
                                     End If
                                 End If
-                                If CInt(iHour) <= 23 Then
-
-                                Else
+                                If CInt(iHour) > 23 Then
                                     iHour = StringTable.ReadString(225)
                                 End If
-                                If CInt(iMinute) <= 59 Then
-
-                                Else
+                                If CInt(iMinute) > 59 Then
                                     iMinute = StringTable.ReadString(377)
                                 End If
 
@@ -1309,14 +1294,10 @@ Public Class TimeTravel
                             Case 5
                                 iHour = iMonthT & iMonthO
                                 iMinute = iDayT & iDayO
-                                If CInt(iHour) <= 23 Then
-
-                                Else
+                                If CInt(iHour) > 23 Then
                                     iHour = StringTable.ReadString(225)
                                 End If
-                                If CInt(iMinute) <= 59 Then
-
-                                Else
+                                If CInt(iMinute) > 59 Then
                                     iMinute = StringTable.ReadString(377)
                                 End If
 
@@ -1333,14 +1314,10 @@ Public Class TimeTravel
                                 iMonth = iMonthT & iMonthO
                                 iDay = iDayT & iDayO
                                 iYear = iYear1 & iYear2 & iYear3 & iYear4
-                                If CInt(iMonth) <= 12 Then
-
-                                Else
+                                If CInt(iMonth) > 12 Then
                                     iMonth = StringTable.ReadString(133)
                                 End If
-                                If CInt(iDay) <= 31 Then
-
-                                Else
+                                If CInt(iDay) > 31 Then
                                     iDay = StringTable.ReadString(362)
                                 End If
                                 If iMonth = StringTable.ReadString(236) Then
