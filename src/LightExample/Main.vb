@@ -101,11 +101,11 @@ Public Class Main
             ' Offsets are in the vehicle's local space: X is ±1.0 to either side, Y is -1.5 at the
             ' rear or 1.17 at the front, and Z is 0.6 below centre. GetOffsetPosition turns them
             ' into world positions that follow the car's heading.
-            Dim LightOneOffset As Vector3 = New Vector3(1.0F, -1.5F, -0.6F)
-            propagatorLightFive.Position = Player.Character.CurrentVehicle.GetOffsetPosition(LightOneOffset)
+            Dim LightFiveOffset As Vector3 = New Vector3(1.0F, -1.5F, -0.6F)
+            propagatorLightFive.Position = Player.Character.CurrentVehicle.GetOffsetPosition(LightFiveOffset)
 
-            Dim LightTwoOffset As Vector3 = New Vector3(-1.0F, -1.5F, -0.6F)
-            propagatorLightSix.Position = Player.Character.CurrentVehicle.GetOffsetPosition(LightTwoOffset)
+            Dim LightSixOffset As Vector3 = New Vector3(-1.0F, -1.5F, -0.6F)
+            propagatorLightSix.Position = Player.Character.CurrentVehicle.GetOffsetPosition(LightSixOffset)
 
             Dim LightThreeOffset As Vector3 = New Vector3(1.0F, 1.17F, -0.6F)
             propagatorLightThree.Position = Player.Character.CurrentVehicle.GetOffsetPosition(LightThreeOffset)
@@ -144,7 +144,7 @@ Public Class Main
         If isKeyPressed(Keys.LShiftKey) Then
 
 
-            Dim LightFiveOffset As Vector3
+            Dim RearOffset As Vector3
 
             If Player.Character.isInVehicle = True Then
                 If Player.Character.CurrentVehicle.Model = StringTable.ReadString(268) Then
@@ -152,11 +152,11 @@ Public Class Main
                     propagatorLightOne.Enabled = True
                     propagatorLightTwo.Enabled = True
                     ' Offsets are ±0.38 across, 2.35 behind centre and 0.6 above it.
-                    LightFiveOffset = New Vector3(0.38F, -2.35F, 0.6F)
-                    propagatorLightOne.Position = Player.Character.CurrentVehicle.GetOffsetPosition(LightFiveOffset)
+                    RearOffset = New Vector3(0.38F, -2.35F, 0.6F)
+                    propagatorLightOne.Position = Player.Character.CurrentVehicle.GetOffsetPosition(RearOffset)
 
-                    LightFiveOffset = New Vector3(-0.38F, -2.35F, 0.6F)
-                    propagatorLightTwo.Position = Player.Character.CurrentVehicle.GetOffsetPosition(LightFiveOffset)
+                    RearOffset = New Vector3(-0.38F, -2.35F, 0.6F)
+                    propagatorLightTwo.Position = Player.Character.CurrentVehicle.GetOffsetPosition(RearOffset)
 
                     propagatorLightOne.Color = System.Drawing.Color.LightSalmon
                     propagatorLightTwo.Color = System.Drawing.Color.LightSalmon

@@ -709,7 +709,7 @@ Public Class TimeTravel
 
 
             ' The last-departed row appears only after a jump sets ShowLastDeparted. Until then
-            ' DelorianDayThing_PerFrameDrawing paints blanks in the same row.
+            ' BlankLastDeparted_PerFrameDrawing paints blanks in the same row.
             If ShowLastDeparted Then
                 PosX = 0.79F
                 PosY = 0.509F
@@ -841,7 +841,7 @@ Public Class TimeTravel
     ''' and 0.8446 for the day, 0.865 to 0.902 for the year, 0.929 and 0.939 for the hour, and
     ''' 0.9625 and 0.9725 for the minutes.
     ''' </summary>
-    Private Sub DelorianDayThing_PerFrameDrawing(sender As Object, e As GraphicsEventArgs) Handles Me.PerFrameDrawing
+    Private Sub BlankLastDeparted_PerFrameDrawing(sender As Object, e As GraphicsEventArgs) Handles Me.PerFrameDrawing
         If ShowLastDeparted = False Then
             PosX = 0.79F
             PosY = 0.509F
