@@ -1,4 +1,4 @@
-' Issue 6: refuelling and the effects around the jump. The natives and effects behind string
+' Refuelling and the effects around the jump. The natives and effects behind string
 ' table entries show in the log by their offsets.
 Public Class EffectTests
     Inherits HostTest

@@ -1,4 +1,4 @@
-' Issue 7: hover conversion and the lights.
+' Hover conversion and the lights.
 Public Class HoverAndLightTests
     Inherits HostTest
 

@@ -1,4 +1,4 @@
-' Issue 8: radio control and the music overlay.
+' Radio control and the music overlay.
 Imports System.IO
 
 Public Class RadioControlTests

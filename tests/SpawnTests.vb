@@ -1,4 +1,4 @@
-' Issue 5: keys 1, 3 and 4, and the repair after key 1.
+' Keys 1, 3 and 4, and the repair after key 1.
 Public Class SpawnTests
     Inherits HostTest
 

@@ -1,4 +1,4 @@
-' Issue 4: the time circuits of TimeTravel.TimeTravel and TimeTravel.Trainer. With the stand-in
+' The time circuits of TimeTravel.TimeTravel and TimeTravel.Trainer. With the stand-in
 ' string table the five cars are the models "246", "257", "268", "281" and "292".
 Public Class TimeCircuitTests
     Inherits HostTest

@@ -1,4 +1,4 @@
-' Issue 9: the world around: real-time clock, densities, Doc's mission, tutorial, twinkle, speed
+' The world around: real-time clock, densities, Doc's mission, tutorial, twinkle, speed
 ' meter, Hill Valley.
 Imports System.IO
 
