@@ -134,8 +134,6 @@ Public Class TimeTravel
 
         ' One player is reused, so Stop on disarm cuts the same clip that Play started on arming.
         Soundplayer = New System.Media.SoundPlayer(MediaResources.TimeTravel_sparks)
-
-        Interval = 1
     End Sub
     Sub delorean_tick(sender As Object, e As EventArgs) Handles MyBase.Tick
         ' In radio-control mode, iMonth is translated to RCMonth every tick. Each of the twelve
